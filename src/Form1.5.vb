@@ -1,0 +1,578 @@
+Imports System.IO
+Imports System.Management
+
+Partial Public Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Private myicon As IntPtr
+    Private theicon As Icon
+    Public GoogleItem As String
+    Public Loading As Boolean
+    Public ProcSelIndex As Integer
+    Private Const SHGFI_ICON As Integer = 256
+    Private xxc As Object
+    Private LWL As ListViewItem
+    Private b As ListviewItemSorterClass
+
+    Friend WithEvents ContextMenuStrip3 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ListView6 As System.Windows.Forms.ListView
+
+    Public Sub LoadProcesses()
+        Cursor = Cursors.WaitCursor
+        ListW.BeginUpdate()
+        Dim ProList() As System.Diagnostics.Process = _
+              System.Diagnostics.Process.GetProcesses()
+        ListW.Visible = True
+        ListW.Items.Clear()
+        ListW.Columns.Clear()
+        ' Column order is relied on elsewhere: SubItems(4) must stay the process ID, which the ban
+        ' and priority handlers read.
+        ListW.Columns.Add("Process Name", 100, HorizontalAlignment.Left)
+        ListW.Columns.Add("Memory Used", 100, HorizontalAlignment.Right)
+        ListW.Columns.Add("Responding", 80, HorizontalAlignment.Left)
+        ListW.Columns.Add("Priority", 100, HorizontalAlignment.Left)
+        ListW.Columns.Add("ID", 70, HorizontalAlignment.Left)
+        ListW.Columns.Add("Program location", 200, HorizontalAlignment.Left)
+        Me.Update()
+
+        For Each proc As System.Diagnostics.Process In ProList
+            LWL = ListW.Items.Add(proc.ProcessName, 54)
+            Dim SD As String
+
+            ' WorkingSet64 is in bytes, and the units step by 1000, not 1024. For example, 45000
+            ' shows as "45.00 KB" and 2500000 as "2.50 MB".
+            SD = proc.WorkingSet64.ToString
+            If SD <> "" Then
+                If CDbl(SD) < 1000 Then
+                    SD = FormatNumber(CStr(SD), 2).ToString
+                    SD &= " B"
+                ElseIf CDbl(SD) > 1000 And CDbl(SD) < 100000 Then
+                    SD = FormatNumber(CDbl(SD) / 1000, 2).ToString
+                    SD &= " KB"
+                ElseIf CDbl(SD) > 100000 Then
+                    SD = FormatNumber(CDbl(SD) / 1000000, 2).ToString
+                    SD &= " MB"
+                End If
+
+
+            End If
+            LWL.Tag = proc.ProcessName
+            LWL.SubItems.Add(SD)
+            LWL.SubItems.Add(proc.Responding)
+            ' Reading PriorityClass throws for processes this account can't open, so those rows
+            ' show "Unknown".
+            Try
+                LWL.SubItems.Add(proc.PriorityClass.ToString)
+
+            Catch ex As Exception
+                LWL.SubItems.Add("Unknown")
+            End Try
+            LWL.SubItems.Add(proc.Id)
+            ' MainModule throws for processes that can't be opened. Such a row gets no path column
+            ' and keeps image 54.
+            Try
+                LWL.SubItems.Add((proc.MainModule.FileName))
+
+                myicon = ExtractIcon(IntPtr.Zero, proc.MainModule.FileName, 0)
+                theicon = Icon.FromHandle(Me.myicon)
+                processImg.Images.Add(theicon)
+                LWL.ImageIndex = xxc
+                xxc = xxc + 1
+
+            Catch ex As Exception
+            End Try
+
+
+        Next
+        ListW.EndUpdate()
+        DestroyIcon(Me.myicon)
+        Cursor = Cursors.Default
+
+    End Sub
+
+    Public Sub LoadServices()
+
+        Dim Services() As System.ServiceProcess.ServiceController
+
+
+        Dim y As Integer = 1
+
+        Services = ServiceProcess.ServiceController.GetServices
+
+
+        ListView6.Visible = True
+        ListView6.Visible = True
+        ListView6.Items.Clear()
+        ListView6.Columns.Clear()
+        ListView6.Columns.Add("Service", 315, HorizontalAlignment.Left)
+        ListView6.Columns.Add("Name", 175, HorizontalAlignment.Left)
+        ListView6.Columns.Add("Status", 100, HorizontalAlignment.Left)
+
+        ListView6.Columns.Add("Service Type", 250, HorizontalAlignment.Left)
+
+        Dim service As ServiceProcess.ServiceController
+        For y = 0 To Services.Length - 1
+
+            service = Services(y)
+
+            LWL = ListView6.Items.Add((service.DisplayName), 83)
+            ' Statuses are matched on the lowercased enum name. Pending states fall to black.
+            Select Case LCase(service.Status.ToString)
+                Case "stopped"
+                    LWL.ForeColor = Color.Red
+
+                Case "running"
+                    LWL.ForeColor = Color.Green
+
+                Case "paused"
+                    LWL.ForeColor = Color.Orange
+
+                Case Else
+                    LWL.ForeColor = Color.Black
+            End Select
+            LWL.SubItems.Add(service.ServiceName)
+
+            LWL.SubItems.Add(service.Status.ToString)
+
+            LWL.SubItems.Add(service.ServiceType.ToString)
+
+            LWL.SubItems.Add(y + 1)
+        Next
+
+        Cursor = Cursors.Default
+        ListView6.Update()
+
+    End Sub
+
+    ''' <summary>
+    ''' Tab 1 loads processes and tab 2 loads services. Only tab 0 shows the second panel.
+    ''' </summary>
+    Private Sub TabControl1_Selected(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlEventArgs) Handles TabControl1.Selected
+        If e.TabPageIndex = 1 Then
+            SplitContainer1.Panel2Collapsed = True
+            LoadProcesses()
+        ElseIf e.TabPageIndex = 2 Then
+            SplitContainer1.Panel2Collapsed = True
+            LoadServices()
+        ElseIf e.TabPageIndex = 0 Then
+            SplitContainer1.Panel2Collapsed = False
+        End If
+    End Sub
+
+
+    Private Sub ListW_ColumnClick(ByVal sender As Object, _
+    ByVal e As System.Windows.Forms.ColumnClickEventArgs) _
+    Handles ListW.ColumnClick
+
+        ' Assigning ListViewItemSorter sorts at once, so it is set only on the first click; later
+        ' clicks call Sort. InvertSortOrder runs on every click, so each click on a column
+        ' reverses the previous order.
+        If b Is Nothing Then
+            b = New ListviewItemSorterClass
+            ListW.ListViewItemSorter = Nothing
+        End If
+        b.CultureInfoName = "iv"
+        b.Column = e.Column
+        b.ColumnType = b.DetectColumnType(ListW, e.Column)
+        b.CompareMethod = CompareMethod.Text
+        b.CompareFromLeftToDiff = False
+        b.InvertSortOrder()
+
+        If (ListW.ListViewItemSorter Is Nothing) Then
+            ListW.ListViewItemSorter = b
+        Else
+            ListW.Sort()
+        End If
+    End Sub
+
+    Private Sub ListW_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListW.MouseUp
+
+        If Trim(ListW.Items(ProcSelIndex).SubItems(0).Text) = "" Then
+            MsgBox("Select an item in the list below before pressing the Google button", MsgBoxStyle.Information)
+            Exit Sub
+        End If
+        GoogleItem = ListW.Items(ProcSelIndex).SubItems(0).Text
+
+    End Sub
+
+    Private Sub ListW_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListW.SelectedIndexChanged
+        If ListW.SelectedIndices.Count > 0 Then
+
+            Dim indexx As Object
+            indexx = ListW.SelectedIndices(0)
+            If indexx >= 0 Then
+                ProcSelIndex = indexx
+                ListW.ContextMenuStrip = ContextMenuStrip4
+            End If
+        Else
+            ListW.ContextMenuStrip = ContextMenuStrip3
+        End If
+
+    End Sub
+    ''' <summary>
+    ''' strState must be exactly "Start", "Stop", "Pause" or "Resume", matched case-sensitively.
+    ''' strServiceName is compared with the WMI Name property, which is the service's key name, not
+    ''' its display name.
+    ''' </summary>
+    Function ServicesState(ByVal strState As String, ByVal strServiceName As String) As Boolean
+        Const SERVICE_STATE As String = "Win32_Service"
+        ' This sets the process-wide default path, which ManagementClass instances created only
+        ' from a class name also use.
+        ManagementPath.DefaultPath = _
+                    New ManagementPath(String.Format("\\{0}\root\CIMV2", Environment.MachineName))
+        Dim Bystate As Boolean = True
+
+        Dim scopeIncludeDLL As New ManagementClass(SERVICE_STATE)
+        Dim instanceIncludeDLL As ManagementObject
+        For Each instanceIncludeDLL In scopeIncludeDLL.GetInstances
+
+            Try
+
+                If instanceIncludeDLL.Properties("Name").Value = strServiceName Then
+                    Select Case strState
+                        Case "Start"
+                            instanceIncludeDLL.InvokeMethod("StartService", Nothing, Nothing)
+                        Case "Stop"
+                            instanceIncludeDLL.InvokeMethod("StopService", Nothing, Nothing)
+                        Case "Pause"
+                            instanceIncludeDLL.InvokeMethod("PauseService", Nothing, Nothing)
+                        Case "Resume"
+                            instanceIncludeDLL.InvokeMethod("ResumeService", Nothing, Nothing)
+
+                    End Select
+
+                    ' The loop stops at the first matching service even when strState matched no
+                    ' case.
+                    Exit For
+                End If
+
+            Catch
+
+                MsgBox("Service could not change state.")
+
+
+            End Try
+
+        Next
+
+
+    End Function
+
+    Public Sub LoadBasic(ByRef lvwView As ListView, ByVal sFileName As String)
+
+        Dim intFileNumber As Integer
+
+        Dim intIndex As Integer
+        Dim lvwGroup As ListViewGroup
+        Dim strLine As String
+        Dim vntLineParts As Object
+
+
+        Dim x As Integer
+
+        intFileNumber = FreeFile()
+        intIndex = 0
+        lvwGroup = startList.Groups.Item(0)
+
+        Try
+            With startList
+
+                .View = View.Details
+                .Items.Clear()
+                .BeginUpdate()
+                FileOpen(intFileNumber, sFileName, OpenMode.Input)
+
+                While Not EOF(intFileNumber)
+                    ' Input stops at a comma as well as at a line end, so a field holding a comma
+                    ' splits the entry across two list items.
+                    Input(intFileNumber, strLine)
+                    vntLineParts = Split(strLine, ";")
+
+                    .Items.Add(vntLineParts(0))
+                    Dim index As Integer = 1
+                    ' Each line needs at least Columns.Count fields, and at least four. A shorter
+                    ' line throws, the error message is shown, and no later lines are loaded.
+                    For x = index To .Columns.Count - 1
+                        ' The order of these checks matters: a path under HKEY_CURRENT_USER goes
+                        ' to group 1 even if it also contains the AutoBlock key.
+                        If InStr(vntLineParts(3).ToString, "HKEY_CURRENT_USER\") Then
+                            lvwGroup = startList.Groups.Item(1)
+
+                        ElseIf InStr(vntLineParts(3).ToString, "SOFTWARE\Drasara\AutoBlock\") Then
+                            lvwGroup = startList.Groups.Item(4)
+
+                        ElseIf InStr(vntLineParts(3).ToString, "HKEY_LOCAL_MACHINE\") Then
+                            lvwGroup = startList.Groups.Item(0)
+
+                        ElseIf InStr(LCase(vntLineParts(3).ToString), "\startup\") Then
+                            lvwGroup = startList.Groups.Item(3)
+
+
+                        End If
+
+                        .Items(intIndex).SubItems.Add(vntLineParts(x))
+
+                    Next
+                    ' A line that matches none of the checks keeps the group chosen for the
+                    ' previous line. Before any match that is group 0.
+                    .Items(intIndex).Group = lvwGroup
+
+                    intIndex += 1
+                End While
+
+                .EndUpdate()
+            End With
+
+            FileClose(intFileNumber)
+
+        Catch ex As Exception
+            MessageBox.Show("Error loading file", "File Error", MessageBoxButtons.OK)
+
+        Finally
+            FileClose(intFileNumber)
+
+        End Try
+
+    End Sub
+    Public Sub SaveList(ByRef lvwView As ListView, ByVal sFileName As String)
+
+        Dim intFileNumber As Integer
+        Dim intIndex As Integer, iCount As Integer
+        Dim x As Long
+        Dim strLine As String
+        intFileNumber = FreeFile()
+
+        ' Nothing is written while Loading is True, so the file isn't rewritten from a partly
+        ' filled list.
+        If Loading = True Then Exit Sub
+
+        x = lvwView.Columns.Count - 1
+        ' At least subitem 1 is always written, so every item needs one, even in a single-column
+        ' view.
+        If x < 1 Then x = 1
+
+        ' Output mode empties the file before writing.
+        FileOpen(intFileNumber, sFileName, OpenMode.Output)
+
+        For iCount = 0 To lvwView.Items.Count - 1
+
+            ' Every field ends with ";". With five columns a line reads "n;s1;s2;s3;s4;", which
+            ' splits into six parts. LoadBasic uses only parts 0 to 4, so the empty last part is
+            ' ignored.
+            strLine = lvwView.Items(iCount).Text & ";"
+            For intIndex = 1 To x
+                strLine = strLine & lvwView.Items(iCount).SubItems(intIndex).Text & ";"
+            Next
+            Print(intFileNumber, strLine & vbCrLf)
+            strLine = ""
+        Next
+
+        FileClose(intFileNumber)
+
+    End Sub
+
+    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
+
+        If Trim(ListW.Items(ProcSelIndex).SubItems(4).Text) = "" Then
+            MsgBox("You need to select a process in the process list first", MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
+        Dim proc As Process
+        Try
+            ' GetProcessById throws if the process has exited since the list was loaded; the ban
+            ' is then skipped without a message.
+            proc = Process.GetProcessById(ListW.Items(ProcSelIndex).SubItems(4).Text)
+            Dim arg As BanType
+            ' The combo box's item order must match the BanType values, since the index is used as
+            ' the ban type.
+            arg = ComboBox1.SelectedIndex
+            add_ban(proc.ProcessName, arg)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click
+
+        If Ban_list.SelectedItems.Count > 0 Then
+
+            For Each proc As ListViewItem In Ban_list.SelectedItems
+
+                remove_ban(proc.Tag)
+
+            Next
+        End If
+
+    End Sub
+
+    Private Sub TabPage2_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage2.GotFocus
+        Application.DoEvents()
+        Me.Update()
+        LoadProcesses()
+    End Sub
+
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+        Try
+            For Each proc As ListViewItem In Ban_list.Items
+                remove_ban(proc.Tag)
+            Next
+
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' &amp;H4000 is BelowNormal in ProcessPriorityClass.
+    ''' </summary>
+    Private Sub LowToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LowToolStripMenuItem.Click
+        proisetter(&H4000)
+
+    End Sub
+
+    Private Sub ToolStripMenuItem3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem3.Click
+
+        ' &H20 is Normal in ProcessPriorityClass.
+        proisetter(&H20)
+
+    End Sub
+
+    Private Sub ToolStripMenuItem2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
+
+        ' &H8000 is AboveNormal in ProcessPriorityClass.
+        proisetter(&H8000)
+    End Sub
+
+    Private Sub NormalToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles NormalToolStripMenuItem.Click
+        ' &H40 is Idle in ProcessPriorityClass.
+        proisetter(&H40)
+
+    End Sub
+
+    Private Sub ToolStripMenuItem4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem4.Click
+        ' &H80 is High in ProcessPriorityClass.
+        proisetter(&H80)
+
+    End Sub
+
+    Private Sub HighToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HighToolStripMenuItem.Click
+        ' &H100 is RealTime in ProcessPriorityClass.
+        proisetter(&H100)
+
+    End Sub
+
+    Private Sub proisetter(ByVal ProClass As Integer)
+
+        Dim proc As Process
+        Try
+            proc = Process.GetProcessById(ListW.Items(ProcSelIndex).SubItems(4).Text)
+            ' The Integer is converted to ProcessPriorityClass. If the process has exited or can't
+            ' be opened, the exception is caught and a message is shown.
+            proc.PriorityClass = ProClass
+
+        Catch ex As Exception
+            MsgBox("Could not change process priority.", MsgBoxStyle.Information)
+        Finally
+            proc = Nothing
+        End Try
+
+        ' The list is reloaded even after a failure, so the Priority column shows the priority the
+        ' process actually has.
+        LoadProcesses()
+    End Sub
+
+    Private Sub TextBox9_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox9.MouseEnter
+        TextBox9.Enabled = True
+        TextBox9.Text = "ww"
+    End Sub
+
+
+    Private Sub FileSystemWatcher2_Changed(ByVal sender As System.Object, ByVal e As System.IO.FileSystemEventArgs) Handles FileSystemWatcher2.Changed
+        If MsgBox(TimeOfDay.ToString("HH:mm:ss") & vbNewLine & "-- " & e.Name & " --" & "has been changed, would you like to undo the change ? ", MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then
+            MsgBox("Change Blocked.", MsgBoxStyle.Information)
+        End If
+    End Sub
+
+    Private Sub FileSystemWatcher2_Created(ByVal sender As System.Object, ByVal e As System.IO.FileSystemEventArgs) Handles FileSystemWatcher2.Created
+        If MsgBox(TimeOfDay.ToString(" HH:mm:ss") & " " & e.FullPath & " has been changed, would you like to undo the change ? ", MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then
+            MsgBox("Change Blocked.", MsgBoxStyle.Information)
+        End If
+    End Sub
+
+    Private Sub FileSystemWatcher2_Deleted(ByVal sender As System.Object, ByVal e As System.IO.FileSystemEventArgs) Handles FileSystemWatcher2.Deleted
+        If MsgBox(TimeOfDay.ToString("HH:mm:ss") & " " & e.FullPath & " has been changed, would you like to undo the change ? ", MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then
+            MsgBox("Change Blocked.", MsgBoxStyle.Information)
+        End If
+
+    End Sub
+
+    Private Sub FileSystemWatcher2_Renamed(ByVal sender As System.Object, ByVal e As System.IO.RenamedEventArgs) Handles FileSystemWatcher2.Renamed
+        If MsgBox(TimeOfDay.ToString("HH:mm:ss") & " " & e.FullPath & " has been changed, would you like to undo the change ? ", MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then
+            MsgBox("Change Blocked.", MsgBoxStyle.Information)
+        End If
+    End Sub
+
+    Private Sub Button10_Click(ByVal sender As Object, ByVal e As EventArgs)
+
+        Dim proc As Integer
+        ' Waiting for net.bat to finish means net.log is complete before listrmproc reads it.
+        proc = Shell("net.bat", AppWinStyle.MinimizedFocus, True)
+        listrmproc()
+    End Sub
+    Private Function listrmproc()
+        Dim ary() As String
+
+        ListView1.Items.Clear()
+        Dim filenum As Integer = FreeFile()
+        FileOpen(filenum, "net.log", OpenMode.Input)
+        ' The first four lines are treated as headers and skipped.
+        Dim header1 As String = LineInput(filenum)
+        Dim header2 As String = LineInput(filenum)
+        Dim cols As String = LineInput(filenum)
+        Dim lines As String = LineInput(filenum)
+        While Not EOF(filenum)
+
+            Dim line As String = LineInput(filenum)
+
+            If line = "" Then
+                Continue While
+            End If
+
+            ' From here on a failing statement is skipped and the next one runs. If a PID has
+            ' exited, GetProcessById fails and the row is still added, without a process name.
+            On Error Resume Next
+            ' Splitting on a single space leaves an empty entry for each extra space, so ary(4) is
+            ' the fifth token counting those empties and depends on the exact spacing after the
+            ' protocol.
+            ary = Split(Trim(line), " ")
+            Dim proto As String = ary(0)
+            Select Case proto
+                Case "TCP" ' we currently only want TCP
+
+                    Dim local_address As String = Trim(ary(4))
+                    ' Fields are cut at fixed widths counted from the line's end, so columns must
+                    ' stay right-aligned. For an 80-character line the PID is characters 76 to 80,
+                    ' the state 60 to 74 and the remote address 35 to 56.
+                    Dim state As String = Microsoft.VisualBasic.Left(Microsoft.VisualBasic.Right(line, 21), 15)
+                    Dim remote_address As String = Microsoft.VisualBasic.Left(Microsoft.VisualBasic.Right(line, 46), 22)
+                    Dim pid As String = Microsoft.VisualBasic.Right(line, 5)
+                    Dim item As New ListViewItem(Trim(pid), 0)
+                    item.SubItems.Add(Trim(proto))
+                    item.SubItems.Add(Trim(local_address))
+                    item.SubItems.Add(Trim(remote_address))
+                    item.SubItems.Add(Trim(state))
+                    item.SubItems.Add(Process.GetProcessById(pid).ProcessName)
+                    ListView1.Items.AddRange(New ListViewItem() {item})
+
+                Case Else
+                    ' The first line whose first token isn't TCP ends the whole read, including
+                    ' any TCP lines after it.
+                    GoTo finished
+            End Select
+
+        End While
+finished:
+
+        FileClose(filenum)
+    End Function
+
+End Class
