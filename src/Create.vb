@@ -229,8 +229,14 @@ Public Class Create
             .szTypeName = New String(Chr(0), 80)
         End With
         ' SHGFI_LARGEICON is 0, so the flags come to &H100. The icon is still the large one.
-        retVal = SHGetFileInfo(strFileName, 0, shfi, Marshal.SizeOf(shfi), SHGFI_ICON Or SHGFI_LARGEICON)
-        bmpIcon = System.Drawing.Icon.FromHandle(shfi.hIcon).ToBitmap
+        ' Where the shell gives no icon (no file, or no shell32 on this host) a blank image is
+        ' added instead, so the list still holds one image.
+        Try
+            retVal = SHGetFileInfo(strFileName, 0, shfi, Marshal.SizeOf(shfi), SHGFI_ICON Or SHGFI_LARGEICON)
+            bmpIcon = System.Drawing.Icon.FromHandle(shfi.hIcon).ToBitmap
+        Catch ex As Exception
+            bmpIcon = New Bitmap(32, 32)
+        End Try
         ' Keyed by file name. The list scales each image to its 32x32 size.
         imlLargeListView.Images.Add(strFileName.ToString, bmpIcon)
     End Sub

@@ -26,8 +26,9 @@ Partial Public Class Form1
 
 #Region "Banlist Methods"
 
-    Private banfile As String
-    Private BanHash As Hashtable
+    ' The ban file lies beside the program, as the saved list does.
+    Private banfile As String = Application.ExecutablePath & "ban.se"
+    Private BanHash As New Hashtable
 
     Private Sub load_ban()
         ' File format is one "ProcessName = BanType" pair per CrLf-ended line, as written by
@@ -37,7 +38,7 @@ Partial Public Class Form1
             Dim contents = file.ReadToEnd()
             file.Close()
             BanHash.Clear()
-            Ban_list.Clear()
+            Ban_list.Items.Clear()
             Dim entries = Split(contents, vbCrLf)
             For Each entry In entries
                 Dim kv = Split(entry, " = ")
@@ -70,7 +71,7 @@ Partial Public Class Form1
         ' program.
         If ProcessName <> currentProc.ProcessName Then
             Dim file As New StreamWriter(banfile, True)
-            file.WriteLine(ProcessName + " = " + CStr(BanType))
+            file.Write(ProcessName + " = " + CStr(BanType) + vbCrLf)
             file.Close()
             ' Reloading rebuilds BanHash and Ban_list from the file, so all three stay in step
             ' after the append.
@@ -95,7 +96,7 @@ Partial Public Class Form1
             contents = reader.ReadToEnd()
             reader.Close()
             ' Every copy of the line is removed, including duplicates that load_ban had ignored;
-            ' WriteLine ends lines with CrLf on Windows, which this pattern relies on.
+            ' add_ban ends each line with CrLf, which this pattern relies on.
             contents = Replace(contents, toremove + vbCrLf, "")
             File.Delete(banfile)
             Dim writer As New StreamWriter(File.Create(banfile))
@@ -278,18 +279,18 @@ Partial Public Class Form1
     ''' <summary>
     ''' Returns the path up to its second backslash and sets OsDrive to the part up to the first.
     ''' Example: "C:\Windows\system32" gives OsDrive "C:\" and returns "C:\Windows\". The input must
-    ''' contain at least two backslashes.
+    ''' contain at least two backslashes; without them the whole path is returned.
     ''' </summary>
     Private Function GetOsDir(ByVal PathIn As String, ByRef OsDrive As String) As String
         Dim i As Integer = 0
         Dim Order As Char = "*"
-        Do While Order <> "\"
+        Do While Order <> "\" And i <= Len(PathIn)
             i += 1
             Order = CChar(Mid(PathIn, i, 1))
         Loop
         OsDrive = Mid(PathIn, 1, i)
         Order = "*"
-        Do While Order <> "\"
+        Do While Order <> "\" And i <= Len(PathIn)
             i += 1
             Order = CChar(Mid(PathIn, i, 1))
         Loop

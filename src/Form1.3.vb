@@ -553,6 +553,7 @@ Partial Public Class Form1
         NotifyIcon1.Text = "Monitoring of startup locations has stopped.."
         ToolStripStatusLabel1.Text = "Monitoring of startup locations has stopped..."
         Monitoring = False
+        Timer1.Enabled = False
     End Sub
 
     Private Sub PauseMonitorToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

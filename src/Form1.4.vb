@@ -97,14 +97,14 @@ Partial Public Class Form1
         For Each tmp In CompareArrays(RegistryArray, RegistryArray2)
             ' Starts as the Windows logo and is replaced only when ExtractAssociatedIcon succeeds.
             icon1 = SystemIcons.WinLogo
+            ' tmp1, tmp6 and tmp8 are read after StartUpLocationOnly(tmp), so that call must
+            ' stay ahead of the Auto Block test and the lines that use them.
+            StartUpLocationOnly(tmp)
             '====================================
             'Check the startupcentral file
             For loopcount = 0 To ListBox1.Items.Count - 1
                 If InStr(ListBox1.Items(loopcount), tmp6) Then
                     MonitorWin.RegBlock = False
-                    ' tmp1 and tmp8 are read after StartUpLocationOnly(tmp), so that call must
-                    ' stay ahead of the lines that use them.
-                    StartUpLocationOnly(tmp)
                     FileChanged = tmp1
 
                     MonitorWin.Label2.Text = GetFileVersion(tmp8) + vbCr + vbCr + "Has attempted to attach itself to Windows startup"
@@ -126,7 +126,6 @@ Partial Public Class Form1
             Next
             MonitorWin.RegBlock = False
             'unknow file attempting to create registry item - block and show balloon
-            StartUpLocationOnly(tmp)
             FileChanged = tmp1
             MonitorWin.Label2.Text = GetFileVersion(tmp8) + vbCr + vbCr + "Has attempted to attach itself to Windows startup"
 
@@ -363,6 +362,9 @@ TimerRestart:
         Next
         For Each tmp In CompareArrays(RegistryArray, RegistryArray2)
             icon1 = SystemIcons.WinLogo
+            ' tmp6 and tmp8 are read after RegLocationOnly(tmp), so that call must stay ahead of
+            ' the Auto Block test and the lines that use them.
+            RegLocationOnly(tmp)
             '====================================
             'Check the startupcentral file
             For loopcount = 0 To ListBox1.Items.Count - 1
@@ -370,9 +372,6 @@ TimerRestart:
                     ' RegBlock is True on the registry path and False in CompareStartMenu, marking
                     ' which kind of location raised the alert.
                     MonitorWin.RegBlock = True
-                    ' tmp6 and tmp8 are read after RegLocationOnly(tmp), so that call must stay
-                    ' ahead of the lines that use them.
-                    RegLocationOnly(tmp)
                     MonitorWin.FileGoogle = tmp6
                     MonitorWin.Label2.Text = GetFileVersion(Stripper(tmp8)) + vbCr + vbCr + "Has attempted to attach itself to Windows startup"
 
@@ -393,7 +392,6 @@ TimerRestart:
             Next
             MonitorWin.RegBlock = True
             'unknow file attempting to create registry item - block and show balloon
-            RegLocationOnly(tmp)
             MonitorWin.FileGoogle = tmp6
 
             MonitorWin.Label2.Text = GetFileVersion(Stripper(tmp8)) + vbCr + vbCr + "Has attempted to attach itself to Windows startup"
@@ -615,4 +613,5 @@ TimerRestart:
     End Sub
 
     Const SEE_MASK_INVOKEIDLIST As Integer = &HC
+    Private Declare Function ShellExecuteEX Lib "shell32.dll" Alias "ShellExecuteExW" (ByVal lpExecInfo As SHELLEXECUTEINFO) As Boolean
 End Class

@@ -9,7 +9,8 @@ Partial Public Class Form1
     Public GoogleItem As String
     Public Loading As Boolean
     Public ProcSelIndex As Integer
-    Private Const SHGFI_ICON As Integer = 256
+    Private Declare Function ExtractIcon Lib "shell32.dll" (ByVal hIcon As IntPtr, ByVal lpszExeFileName As String, ByVal nIconIndex As Integer) As IntPtr
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
     Private xxc As Object
     Private LWL As ListViewItem
     Private b As ListviewItemSorterClass
@@ -85,7 +86,11 @@ Partial Public Class Form1
 
         Next
         ListW.EndUpdate()
-        DestroyIcon(Me.myicon)
+        ' user32 is missing on some hosts (Mono); the list is complete without freeing the handle.
+        Try
+            DestroyIcon(Me.myicon)
+        Catch ex As Exception
+        End Try
         Cursor = Cursors.Default
 
     End Sub

@@ -16,6 +16,10 @@ Partial Public Class Form1
 #Region "Global variables:"
     Public ServSelIndex As Integer
     Public EditIt As Boolean
+    Public StartupType As String
+    Public PassList As ListView
+    Public PassIndex, FolderIndex As Integer
+    Public NewEntry, EditEntry As Boolean
     Private RestoreItem As Boolean
 #End Region
 

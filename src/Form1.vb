@@ -436,22 +436,23 @@ theend:
                         lvitem.ForeColor = Color.DarkGray
                         lvitem.SubItems.Add(l)
                         lvitem.SubItems.Add(vall)
-                        ' The group follows from the key path text, tested in this order. A path
+                        ' The group follows from the key path text, tested in this order and in
+                        ' upper case, since a registry may give subkey names in lower case. A path
                         ' containing only "HKEY_USER" gets no group.
-                        If InStr(vall, "CURRENT") Then
+                        If InStr(UCase(vall), "CURRENT_USER") Then
                             StartupGroupa = startList.Groups.Item(1)
                             lvitem.Group = StartupGroupa
                             Rootz = "HKEY_CURRENT_USER\"
                             lvitem.SubItems.Add(Rootz)
-                        ElseIf InStr(vall, "LOCAL_MACHINE") Then
+                        ElseIf InStr(UCase(vall), "LOCAL_MACHINE") Then
                             StartupGroupb = startList.Groups.Item(0)
                             lvitem.Group = StartupGroupb
                             Rootz = "HKEY_LOCAL_MACHINE\"
                             lvitem.SubItems.Add(Rootz)
-                        ElseIf InStr(vall, "HKEY_USER") Then
+                        ElseIf InStr(UCase(vall), "HKEY_USER") Then
                             Rootz = "HKEY_USER\"
                             lvitem.SubItems.Add(Rootz)
-                        ElseIf InStr(vall, "WinLog") Then
+                        ElseIf InStr(UCase(vall), "WINLOG") Then
                             StartupGroupc = startList.Groups.Item(2)
                             lvitem.Group = StartupGroupc
                             Rootz = "HKEY_LOCAL_MACHINE\"

@@ -410,6 +410,9 @@ Module ModReg
         Dim lResLen As Integer
         Dim ltype As Integer
         Dim lRootkey As Integer
+        ' Where advapi32 is missing (Mono) the native calls fail and are skipped, so the type stays
+        ' 0 and GetSettingString reads the value through its managed branch.
+        On Error Resume Next
 
         If hKey Is Microsoft.Win32.Registry.ClassesRoot Then
             lRootkey = &H80000000

@@ -1,0 +1,159 @@
+Imports Microsoft.Win32
+
+''' <summary>
+''' The alert shown while monitoring when a program adds itself to Windows startup. Form1 fills
+''' RegBlock, Label2, FileGoogle and ProgIcon and leaves the entry itself in ModGen's tmp fields
+''' (RegLocationOnly or StartUpLocationOnly), then calls Show to ask the user or BlockIt to block
+''' without asking.
+''' </summary>
+Public Class MonitorWin
+    ' True when a registry value raised the alert, False for a startup folder shortcut.
+    Public RegBlock As Boolean
+    ' File name of the program, used for Google and as the Auto Block filter name.
+    Public FileGoogle As String
+
+    ' The entry this window is asking about, taken from the tmp fields when it is shown. A later
+    ' alert or auto block overwrites the tmp fields, so the buttons use these copies.
+    Private ShownRegBlock As Boolean
+    Private ShownRoot As String
+    Private ShownKey As String
+    Private ShownValue As String
+    Private ShownShortcut As String
+    Private ShownProgram As String
+    Private ShownName As String
+
+    ''' <summary>
+    ''' Form1 calls Show for every alert, also while the window is already open, so the entry is
+    ''' taken from the tmp fields here each time and matches what the window shows.
+    ''' </summary>
+    Public Shadows Sub Show()
+        ShownRegBlock = RegBlock
+        If RegBlock = True Then
+            ' After RegLocationOnly: tmp1 root label, tmp3 subkey, tmp8 program, tmp9 value name.
+            ShownRoot = CStr(tmp1)
+            ShownKey = CStr(tmp3)
+            ShownValue = ValueNameOf()
+            ShownShortcut = ""
+        Else
+            ' After StartUpLocationOnly: tmp1 is the shortcut's full path.
+            ShownRoot = ""
+            ShownKey = ""
+            ShownValue = ""
+            ShownShortcut = CStr(tmp1)
+        End If
+        ShownProgram = CStr(tmp8)
+        ShownName = FileGoogle
+        MyBase.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Blocks the entry in the tmp fields without asking. Form1 calls this for an entry that
+    ''' matches an enabled Auto Block filter, so nothing is shown and no message box waits for
+    ''' the user.
+    ''' </summary>
+    Public Sub BlockIt()
+        If RegBlock = True Then
+            RemoveEntry(True, CStr(tmp1), CStr(tmp3), ValueNameOf(), "", False)
+        Else
+            RemoveEntry(False, "", "", "", CStr(tmp1), False)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The value name from the last RegLocationOnly. tmp9 is cut by the length of tmp8, which is
+    ''' "Unknown.exe" when the command is no .exe, so then the name is taken after the last ";"
+    ''' of tmp5 (command;value name).
+    ''' </summary>
+    Private Function ValueNameOf() As String
+        Dim Name As String = CStr(tmp9)
+        If CStr(tmp8) = "Unknown.exe" And InStr(CStr(tmp5), ";") > 0 Then
+            Name = Mid(CStr(tmp5), InStrRev(CStr(tmp5), ";") + 1)
+        End If
+        Return Name
+    End Function
+
+    ''' <summary>
+    ''' Deletes the value from its key, or the shortcut file, then records both baselines again so
+    ''' the change is not reported, and hides the window. Messages are shown only when the user
+    ''' asked for the block from this window.
+    ''' </summary>
+    Private Function RemoveEntry(ByVal IsReg As Boolean, ByVal RootLabel As String, ByVal KeyPath As String, ByVal ValueName As String, ByVal Shortcut As String, ByVal ShowErrors As Boolean) As Boolean
+        Try
+            If IsReg = True Then
+                ' The root labels are the ones RecordReg writes in column 3.
+                Dim Hive As RegistryKey
+                Select Case RootLabel
+                    Case "HKEY_LOCAL_MACHINE\"
+                        Hive = Registry.LocalMachine
+                    Case "HKEY_USER\"
+                        ' The subkey already starts with ".DEFAULT\".
+                        Hive = Registry.Users
+                    Case Else
+                        Hive = Registry.CurrentUser
+                End Select
+                RemoveEntry = DeleteValue(Hive, KeyPath, ValueName)
+            Else
+                If System.IO.File.Exists(Shortcut) Then
+                    System.IO.File.Delete(Shortcut)
+                    RemoveEntry = True
+                End If
+            End If
+        Catch ex As Exception
+            RemoveEntry = False
+        End Try
+        If RemoveEntry = False And ShowErrors = True Then
+            MsgBox("The startup entry could not be removed.", MsgBoxStyle.Exclamation)
+        End If
+        RecordBaselines()
+        If Me.Visible = True Then Me.Hide()
+    End Function
+
+    ''' <summary>
+    ''' Takes the startup locations as they are now as the new baselines, as starting the monitor
+    ''' does.
+    ''' </summary>
+    Private Sub RecordBaselines()
+        Try
+            Form1.ListView1.Items.Clear()
+            Form1.RecordReg(Form1.ListView1)
+            Form1.ListView3.Items.Clear()
+            Form1.RecordStartMenu(Form1.ListView3)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub Allow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Allow.Click
+        ' The entry stays, and the new baselines hold it so it is not reported again.
+        RecordBaselines()
+        Me.Hide()
+    End Sub
+
+    Private Sub Block_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Block.Click
+        RemoveEntry(ShownRegBlock, ShownRoot, ShownKey, ShownValue, ShownShortcut, True)
+    End Sub
+
+    Private Sub AlwaysBlock_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AlwaysBlock.Click
+        RemoveEntry(ShownRegBlock, ShownRoot, ShownKey, ShownValue, ShownShortcut, True)
+        If Trim(ShownName) = "" Then
+            MsgBox("There is no file name to add to the auto block list.", MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
+        Try
+            ' One subkey per file name, read back by Form1.GetAutoBlocked. Blocking the same file
+            ' again only rewrites its entry.
+            Dim AutoKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Drasara\AutoBlock\" & ShownName)
+            AutoKey.SetValue("PathToFile", ShownProgram)
+            AutoKey.SetValue("NameToFilter", ShownName)
+            AutoKey.SetValue("Enabled", "1")
+            AutoKey.Close()
+        Catch ex As Exception
+            MsgBox("There was an error and the program could not be added to the auto block list.", MsgBoxStyle.Exclamation)
+        End Try
+        ' Lists it under Auto Block and puts its name in ListBox1, which the monitor checks.
+        Form1.RefreshAll()
+    End Sub
+
+    Private Sub Google_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Google.Click
+        Form1.GoogleIt(ShownName)
+    End Sub
+End Class

@@ -1,0 +1,191 @@
+Imports System.Reflection
+Imports Microsoft.Win32
+Imports Startup_Defender
+
+''' <summary>
+''' Starts Startup Defender as its own start does (My.Application with Form1 as the main form) and,
+''' once the main window is up, runs every Public Sub named Test* of the test modules inside its
+''' message loop. Prints "N passed, N failed" and exits 1 when a test failed.
+''' With the argument "exit" or "endsession" it is instead a second copy of the program that ends
+''' itself, for the tests of the program's end.
+''' </summary>
+Public Module Harness
+
+    Private Passed, Failed As Integer
+    Private Mode As String = ""
+
+    Public Sub Main(ByVal Args As String())
+        If Args.Length > 0 Then Mode = Args(0)
+        FreshWindows.Apply()
+        IO.File.Delete(Application.ExecutablePath & "ban.se")
+        AddHandler Application.Idle, AddressOf FirstIdle
+        Global.Startup_Defender.My.MyProject.Application.Run(Args)
+    End Sub
+
+    Public ReadOnly Property Defender As Form1
+        Get
+            Return Global.Startup_Defender.My.MyProject.Forms.Form1
+        End Get
+    End Property
+
+    Private Sub FirstIdle(ByVal sender As Object, ByVal e As EventArgs)
+        If Application.OpenForms.Count = 0 Then Exit Sub
+        RemoveHandler Application.Idle, AddressOf FirstIdle
+        Dialogs.Start()
+        If Mode = "exit" Then
+            Dialogs.Answer(MsgBoxResult.Yes)
+            Defender.ToolStripButton18.PerformClick()
+            Environment.Exit(3)
+        ElseIf Mode = "endsession" Then
+            GetType(Form).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Defender, New Object() {Message.Create(Defender.Handle, &H11, IntPtr.Zero, IntPtr.Zero)})
+            Environment.Exit(3)
+        End If
+        For Each t As Type In GetType(Harness).Assembly.GetTypes()
+            For Each m As MethodInfo In t.GetMethods(BindingFlags.Public Or BindingFlags.Static)
+                If m.Name.StartsWith("Test") Then RunOne(t.Name & "." & m.Name, m)
+            Next
+        Next
+        Console.WriteLine(Passed & " passed, " & Failed & " failed")
+        Environment.Exit(If(Failed = 0, 0, 1))
+    End Sub
+
+    Private Sub RunOne(ByVal Name As String, ByVal m As MethodInfo)
+        Try
+            Fresh()
+            m.Invoke(Nothing, Nothing)
+            Passed += 1
+            Console.WriteLine("ok     " & Name)
+        Catch ex As TargetInvocationException
+            Failed += 1
+            Console.WriteLine("FAILED " & Name & ": " & ex.InnerException.ToString())
+        Catch ex As Exception
+            Failed += 1
+            Console.WriteLine("FAILED " & Name & ": " & ex.ToString())
+        End Try
+        Dialogs.Answers.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' Puts each test on the same footing: the startup places and the program's own keys emptied,
+    ''' the Winlogon shell plain explorer.exe, monitoring stopped, the startup list read afresh.
+    ''' </summary>
+    Public Sub Fresh()
+        Defender.Timer1.Enabled = False
+        For Each k As String In New String() {"Software\Microsoft\Windows\CurrentVersion\Run", "Software\Microsoft\Windows\CurrentVersion\RunOnce", "Software\Startup Defender", "SOFTWARE\Drasara1"}
+            Registry.CurrentUser.DeleteSubKeyTree(k, False)
+        Next
+        For Each k As String In New String() {"SOFTWARE\Microsoft\Windows\CurrentVersion\Run", "SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce", "SOFTWARE\Drasara"}
+            Registry.LocalMachine.DeleteSubKeyTree(k, False)
+        Next
+        Registry.Users.DeleteSubKeyTree(".DEFAULT\Software\Microsoft\Windows\CurrentVersion\Run", False)
+        FreshWindows.Apply()
+        Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows NT\CurrentVersion\Winlogon").SetValue("Shell", "explorer.exe")
+        Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Run").Close()
+        Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run").Close()
+        Defender.TextBox10.Text = ""
+        Defender.RefreshAll()
+        Defender.ListView1.Items.Clear()
+        Defender.ListView3.Items.Clear()
+        Defender.RecordReg(Defender.ListView1)
+        Defender.RecordStartMenu(Defender.ListView3)
+        Dialogs.Seen.Clear()
+    End Sub
+
+    Public Sub SetRun(ByVal Hive As RegistryKey, ByVal Name As String, ByVal Command As String)
+        Dim k As RegistryKey = Hive.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
+        k.SetValue(Name, Command)
+        k.Close()
+    End Sub
+
+    Public Function GetRun(ByVal Hive As RegistryKey, ByVal Name As String) As Object
+        Dim k As RegistryKey = Hive.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
+        If k Is Nothing Then Return Nothing
+        GetRun = k.GetValue(Name)
+        k.Close()
+    End Function
+
+    ''' <summary>The row of the list with this name, or Nothing.</summary>
+    Public Function Row(ByVal List As ListView, ByVal Name As String) As ListViewItem
+        For Each Item As ListViewItem In List.Items
+            If Item.Text = Name Then Return Item
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Selects the row as a click would, so SelIndex and the details follow it.</summary>
+    Public Function SelectRow(ByVal List As ListView, ByVal Name As String) As ListViewItem
+        SelectRow = Row(List, Name)
+        Check(SelectRow IsNot Nothing, "no row " & Name)
+        List.SelectedItems.Clear()
+        SelectRow.Selected = True
+        Application.DoEvents()
+    End Function
+
+    ''' <summary>Ticks or unticks a row as the mouse does: MouseUp first, then the check.</summary>
+    Public Sub Tick(ByVal List As ListView, ByVal Name As String, ByVal Checked As Boolean)
+        Dim Item As ListViewItem = SelectRow(List, Name)
+        Defender.MouseClicked = True
+        Item.Checked = Checked
+    End Sub
+
+    Public Sub Check(ByVal Condition As Boolean, ByVal What As String)
+        If Not Condition Then Throw New Exception("check failed: " & What)
+    End Sub
+
+    Public Sub Same(ByVal Expected As Object, ByVal Actual As Object, Optional ByVal What As String = "")
+        If Not Object.Equals(Expected, Actual) Then Throw New Exception("expected <" & CStr(Expected) & "> but was <" & CStr(Actual) & "> " & What)
+    End Sub
+
+    ''' <summary>Waits, pumping messages, until the condition holds or the seconds run out.</summary>
+    Public Function WaitFor(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Double = 5) As Boolean
+        Dim Until As Date = Now.AddSeconds(Seconds)
+        Do Until Condition()
+            If Now > Until Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return True
+    End Function
+End Module
+
+''' <summary>
+''' Closes the message boxes and modal dialogs that the program opens, as a user would: each one
+''' takes the next queued answer (OK when none is queued) and is noted in Seen by its text.
+''' </summary>
+Public Module Dialogs
+    Public Answers As New Queue
+    Public Seen As New List(Of String)
+    Private WithEvents Closer As Timer
+
+    Public Sub Start()
+        Closer = New Timer()
+        Closer.Interval = 50
+        Closer.Enabled = True
+    End Sub
+
+    Public Sub Answer(ByVal ParamArray Results As Object())
+        For Each r As Object In Results
+            Answers.Enqueue(r)
+        Next
+    End Sub
+
+    Private Sub Closer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Closer.Tick
+        For Each f As Form In New ArrayList(Application.OpenForms)
+            If f.Modal And f.Visible Then
+                Dim Reply As Object = If(Answers.Count > 0, Answers.Dequeue(), MsgBoxResult.Ok)
+                Dim TextField As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                If TextField IsNot Nothing Then
+                    Seen.Add(CStr(TextField.GetValue(f)))
+                    For Each b As Button In f.Controls.OfType(Of Button)()
+                        If b.DialogResult = CType(Reply, DialogResult) Then b.PerformClick() : Exit Sub
+                    Next
+                Else
+                    Seen.Add(f.Name)
+                    If TypeOf Reply Is Action(Of Form) Then CType(Reply, Action(Of Form))(f)
+                End If
+                f.Close()
+                Exit Sub
+            End If
+        Next
+    End Sub
+End Module
