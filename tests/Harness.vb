@@ -71,6 +71,7 @@ Public Module Harness
     ''' </summary>
     Public Sub Fresh()
         Defender.Timer1.Enabled = False
+        Defender.Show()
         For Each k As String In New String() {"Software\Microsoft\Windows\CurrentVersion\Run", "Software\Microsoft\Windows\CurrentVersion\RunOnce", "Software\Startup Defender", "SOFTWARE\Drasara1"}
             Registry.CurrentUser.DeleteSubKeyTree(k, False)
         Next
