@@ -32,10 +32,12 @@ Partial Public Class Form1
                 If mygroup.ToString = "Auto Block Programs" Then
                     If startList.Items(e.Index).Checked = False Then
                         SaveSettingString(Microsoft.Win32.Registry.LocalMachine, startList.Items(e.Index).SubItems(3).Text, "Enabled", "1", Startup_Defender.SaveStringType.REG_SZ)
-                        RefreshAll()
+                        ' The list is filled again once the check has ended, since the item being
+                        ' checked must still be in the list then.
+                        BeginInvoke(New MethodInvoker(AddressOf RefreshAll))
                     Else
                         SaveSettingString(Microsoft.Win32.Registry.LocalMachine, startList.Items(e.Index).SubItems(3).Text, "Enabled", "0", Startup_Defender.SaveStringType.REG_SZ)
-                        RefreshAll()
+                        BeginInvoke(New MethodInvoker(AddressOf RefreshAll))
                     End If
                 ElseIf mygroup.ToString = "Windows Shell - Registry Entries" Then
                     If InStr(LCase(startList.Items(e.Index).SubItems(1).Text), "explorer.exe") Then

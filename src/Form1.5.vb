@@ -37,6 +37,8 @@ Partial Public Class Form1
         Me.Update()
 
         For Each proc As System.Diagnostics.Process In ProList
+          LWL = Nothing
+          Try
             LWL = ListW.Items.Add(proc.ProcessName, 54)
             Dim SD As String
 
@@ -82,8 +84,10 @@ Partial Public Class Form1
 
             Catch ex As Exception
             End Try
-
-
+          Catch ex As Exception
+            ' The process ended while the list was read (Mono reads it only now): it is left out.
+            If LWL IsNot Nothing Then ListW.Items.Remove(LWL)
+          End Try
         Next
         ListW.EndUpdate()
         ' user32 is missing on some hosts (Mono); the list is complete without freeing the handle.
@@ -400,7 +404,8 @@ Partial Public Class Form1
 
         If Ban_list.SelectedItems.Count > 0 Then
 
-            For Each proc As ListViewItem In Ban_list.SelectedItems
+            ' remove_ban reloads Ban_list, so the loop walks a copy of the selection.
+            For Each proc As ListViewItem In New ArrayList(Ban_list.SelectedItems)
 
                 remove_ban(proc.Tag)
 
@@ -417,7 +422,7 @@ Partial Public Class Form1
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Try
-            For Each proc As ListViewItem In Ban_list.Items
+            For Each proc As ListViewItem In New ArrayList(Ban_list.Items)
                 remove_ban(proc.Tag)
             Next
 

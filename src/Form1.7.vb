@@ -14,6 +14,8 @@ Partial Public Class Form1
             Exit Function
         End If
         mySearchText = LCase(mySearchText)
+        ' The rows are ticked below as RefreshAll ticks startList's, not by the user.
+        Loading = True
         Dim I As Object
         Dim NewRow As ListViewItem
         Dim NewSubRow As ListViewItem.ListViewSubItem
@@ -61,5 +63,6 @@ Partial Public Class Form1
                 End If
             End If
         Next
+        Loading = False
     End Function
 End Class

@@ -251,9 +251,9 @@ Partial Public Class Form1
     Private Sub ListView5_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListView5.MouseUp
         MouseClicked = True
 
-        ' SelIndex comes from the last selection in ListView5, but GoogleItem is read from
-        ' startList at that same index; an out-of-range index is swallowed and GoogleItem keeps
-        ' its old value.
+        ' SelIndex comes from the last selection in ListView5, and GoogleItem is read from
+        ' ListView5 at that index; an out-of-range index is swallowed and GoogleItem keeps its old
+        ' value.
         If Trim(ListView5.Items(SelIndex).SubItems(0).Text) = "" Then
             MsgBox("Select an item in the list below before pressing the Google button", vbInformation)
             Exit Sub
@@ -261,7 +261,7 @@ Partial Public Class Form1
 
 
             Try
-                GoogleItem = startList.Items.Item(SelIndex).SubItems(0).Text
+                GoogleItem = ListView5.Items.Item(SelIndex).SubItems(0).Text
 
             Catch ex As Exception
             End Try

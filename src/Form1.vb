@@ -353,9 +353,9 @@ Skip4:
             l = New ListViewItem.ListViewSubItem
             l.Text = GetSettingString(RootKey, strPath, Svalue(t))
             lvitem.Group = StartupGroup
-            ' Only HKCU Run commands pass through Stripper before display. The other locations
-            ' show the raw value.
-            lvitem.SubItems.Add(Stripper(l.Text))
+            ' The command is kept as stored, as for the other locations: Disable copies column 1
+            ' and ReEnable writes it back, so a stripped command would lose its arguments.
+            lvitem.SubItems.Add(l)
             lvitem.SubItems.Add("Software\Microsoft\Windows\CurrentVersion\Run")
             lvitem.SubItems.Add("HKEY_CURRENT_USER\")
         Next t
@@ -437,8 +437,7 @@ theend:
                         lvitem.SubItems.Add(l)
                         lvitem.SubItems.Add(vall)
                         ' The group follows from the key path text, tested in this order and in
-                        ' upper case, since a registry may give subkey names in lower case. A path
-                        ' containing only "HKEY_USER" gets no group.
+                        ' upper case, since a registry may give subkey names in lower case.
                         If InStr(UCase(vall), "CURRENT_USER") Then
                             StartupGroupa = startList.Groups.Item(1)
                             lvitem.Group = StartupGroupa
@@ -450,6 +449,8 @@ theend:
                             Rootz = "HKEY_LOCAL_MACHINE\"
                             lvitem.SubItems.Add(Rootz)
                         ElseIf InStr(UCase(vall), "HKEY_USER") Then
+                            ' .DEFAULT rows are listed with HKCU, as GetCU lists them.
+                            lvitem.Group = startList.Groups.Item(1)
                             Rootz = "HKEY_USER\"
                             lvitem.SubItems.Add(Rootz)
                         ElseIf InStr(UCase(vall), "WINLOG") Then

@@ -314,7 +314,7 @@ Module ModGen
             Dim file As Object = Len(FilePath) ' Find the length
             Dim ext As Object = Len(FilePath) - InStr(LCase(FilePath), ".exe")
             Dim path As Object = ext - 3
-            If InStr(FilePath, "\") = 0 Then Stripper = Environment.SystemDirectory + "\system32\shell32.dll"
+            If InStr(FilePath, "\") = 0 Then Return Environment.SystemDirectory + "\system32\shell32.dll"
             ' The kept length works out to the position of ".exe" plus 3, so the cut ends right
             ' after ".exe". For "\"C:\x.exe\"" this is Substring(1, 8), which gives "C:\x.exe"
             ' without the quote.

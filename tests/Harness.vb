@@ -171,18 +171,27 @@ Public Module Dialogs
     End Sub
 
     Private Sub Closer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Closer.Tick
-        For Each f As Form In New ArrayList(Application.OpenForms)
+        Dim Open As New ArrayList(Application.OpenForms)
+        Open.Reverse()
+        For Each f As Form In Open
             If f.Modal And f.Visible Then
                 Dim Reply As Object = If(Answers.Count > 0, Answers.Dequeue(), MsgBoxResult.Ok)
                 Dim TextField As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 If TextField IsNot Nothing Then
                     Seen.Add(CStr(TextField.GetValue(f)))
-                    For Each b As Button In f.Controls.OfType(Of Button)()
-                        If b.DialogResult = CType(Reply, DialogResult) Then b.PerformClick() : Exit Sub
-                    Next
+                    ' Mono's message box buttons carry no DialogResult; the form's own ends it.
+                    f.DialogResult = CType(Reply, DialogResult)
+                    Exit Sub
                 Else
                     Seen.Add(f.Name)
-                    If TypeOf Reply Is Action(Of Form) Then CType(Reply, Action(Of Form))(f)
+                    If TypeOf Reply Is Action(Of Form) Then
+                        ' This tick does not fire again while it runs, so the dialogs the action
+                        ' opens (a message box from a clicked button) get a closer of their own.
+                        Dim Busy As Timer = Closer
+                        Start()
+                        CType(Reply, Action(Of Form))(f)
+                        Busy.Dispose()
+                    End If
                 End If
                 f.Close()
                 Exit Sub
