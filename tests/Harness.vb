@@ -105,6 +105,34 @@ Public Module Harness
         k.Close()
     End Function
 
+    Public Sub Put(ByVal Hive As RegistryKey, ByVal Key As String, ByVal Name As String, ByVal Data As String)
+        Dim k As RegistryKey = Hive.CreateSubKey(Key)
+        k.SetValue(Name, Data)
+        k.Close()
+    End Sub
+
+    Public Function Read(ByVal Hive As RegistryKey, ByVal Key As String, ByVal Name As String) As Object
+        Dim k As RegistryKey = Hive.OpenSubKey(Key)
+        If k Is Nothing Then Return Nothing
+        Read = k.GetValue(Name)
+        k.Close()
+    End Function
+
+    Public Function GroupOf(ByVal List As ListView, ByVal Name As String) As Integer
+        Dim r As ListViewItem = Row(List, Name)
+        Check(r IsNot Nothing, "no row " & Name)
+        Return List.Groups.IndexOf(r.Group)
+    End Function
+
+    ''' <summary>An Auto Block filter as MonitorWin's Always block writes it.</summary>
+    Public Sub AutoBlock(ByVal FileName As String, ByVal Enabled As String)
+        Dim k As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Drasara\AutoBlock\" & FileName)
+        k.SetValue("PathToFile", "C:\p\" & FileName)
+        k.SetValue("NameToFilter", FileName)
+        k.SetValue("Enabled", Enabled)
+        k.Close()
+    End Sub
+
     ''' <summary>The row of the list with this name, or Nothing.</summary>
     Public Function Row(ByVal List As ListView, ByVal Name As String) As ListViewItem
         For Each Item As ListViewItem In List.Items

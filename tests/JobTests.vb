@@ -24,33 +24,6 @@ Public Module JobTests
         Target.GetType().GetMethod(Method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Type() {Args.GetType()}, Nothing).Invoke(Target, New Object() {Args})
     End Sub
 
-    Private Sub SetValue(ByVal Hive As RegistryKey, ByVal Key As String, ByVal Name As String, ByVal Data As String)
-        Dim k As RegistryKey = Hive.CreateSubKey(Key)
-        k.SetValue(Name, Data)
-        k.Close()
-    End Sub
-
-    Private Function GetValue(ByVal Hive As RegistryKey, ByVal Key As String, ByVal Name As String) As Object
-        Dim k As RegistryKey = Hive.OpenSubKey(Key)
-        If k Is Nothing Then Return Nothing
-        GetValue = k.GetValue(Name)
-        k.Close()
-    End Function
-
-    Private Sub AddAutoBlock(ByVal Name As String, ByVal Enabled As String)
-        Dim k As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Drasara\AutoBlock\" & Name)
-        k.SetValue("PathToFile", "C:\Tools\" & Name)
-        k.SetValue("NameToFilter", Name)
-        k.SetValue("Enabled", Enabled)
-        k.Close()
-    End Sub
-
-    Private Function GroupOf(ByVal List As ListView, ByVal Name As String) As Integer
-        Dim Item As ListViewItem = Row(List, Name)
-        Check(Item IsNot Nothing, "no row " & Name)
-        Return List.Groups.IndexOf(Item.Group)
-    End Function
-
     Private Function Mouse() As MouseEventArgs
         Return New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)
     End Function
@@ -122,16 +95,16 @@ Public Module JobTests
         Dim Extra As String() = {Lm & "RunOnceEx", Lm & "RunServices", "SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Run"}
         Try
             SetRun(Registry.LocalMachine, "LmApp", "C:\Tools\lm.exe")
-            SetValue(Registry.LocalMachine, Lm & "RunOnce", "LmOnce", "C:\Tools\once.exe")
-            SetValue(Registry.LocalMachine, Extra(0), "LmOnceEx", "C:\Tools\ex.exe")
-            SetValue(Registry.LocalMachine, Extra(1), "LmService", "C:\Tools\svc.exe")
-            SetValue(Registry.LocalMachine, Extra(2), "LmWow", "C:\Tools\wow.exe")
+            Put(Registry.LocalMachine, Lm & "RunOnce", "LmOnce", "C:\Tools\once.exe")
+            Put(Registry.LocalMachine, Extra(0), "LmOnceEx", "C:\Tools\ex.exe")
+            Put(Registry.LocalMachine, Extra(1), "LmService", "C:\Tools\svc.exe")
+            Put(Registry.LocalMachine, Extra(2), "LmWow", "C:\Tools\wow.exe")
             SetRun(Registry.CurrentUser, "CuApp", "C:\Tools\cu.exe /s")
-            SetValue(Registry.CurrentUser, "Software\Microsoft\Windows\CurrentVersion\RunOnce", "CuOnce", "C:\Tools\cuonce.exe")
-            SetValue(Registry.Users, ".DEFAULT\" & RunKey, "DefApp", "C:\Tools\def.exe")
-            SetValue(Registry.LocalMachine, Winlogon, "Shell", "explorer.exe other.exe")
-            SetValue(Registry.CurrentUser, CuBackup, "OffApp", "C:\Tools\off.exe")
-            AddAutoBlock("evil.exe", "1")
+            Put(Registry.CurrentUser, "Software\Microsoft\Windows\CurrentVersion\RunOnce", "CuOnce", "C:\Tools\cuonce.exe")
+            Put(Registry.Users, ".DEFAULT\" & RunKey, "DefApp", "C:\Tools\def.exe")
+            Put(Registry.LocalMachine, Winlogon, "Shell", "explorer.exe other.exe")
+            Put(Registry.CurrentUser, CuBackup, "OffApp", "C:\Tools\off.exe")
+            AutoBlock("evil.exe", "1")
             Defender.refreshit.PerformClick()
             For Each Name As String In {"LmApp", "LmOnce", "LmOnceEx", "LmService", "LmWow"}
                 Same(0, GroupOf(Defender.startList, Name), Name)
@@ -158,7 +131,7 @@ Public Module JobTests
     Public Sub Test03_Details()
         SetRun(Registry.LocalMachine, "Prog", """" & ProgramExe() & """ /x")
         SetRun(Registry.LocalMachine, "Gone", "C:\Missing\gone.exe")
-        SetValue(Registry.CurrentUser, CuBackup, "ProgOff", """" & ProgramExe() & """")
+        Put(Registry.CurrentUser, CuBackup, "ProgOff", """" & ProgramExe() & """")
         Defender.RefreshAll()
         SelectRow(Defender.startList, "Prog")
         Same("StartupDefender", Defender.TextBox1.Text)
@@ -178,29 +151,29 @@ Public Module JobTests
         ' A registry value keeps its whole command through disable and enable.
         Dim Command As String = """C:\Program Files\Cu\cu.exe"" /min"
         SetRun(Registry.CurrentUser, "CuApp", Command)
-        SetValue(Registry.LocalMachine, Winlogon, "Shell", "explorer.exe other.exe")
-        AddAutoBlock("evil.exe", "1")
+        Put(Registry.LocalMachine, Winlogon, "Shell", "explorer.exe other.exe")
+        AutoBlock("evil.exe", "1")
         Defender.RefreshAll()
         Tick(Defender.startList, "CuApp", False)
         Check(GetRun(Registry.CurrentUser, "CuApp") Is Nothing, "value removed")
-        Same(Command, GetValue(Registry.CurrentUser, CuBackup, "CuApp"), "kept while disabled")
+        Same(Command, Read(Registry.CurrentUser, CuBackup, "CuApp"), "kept while disabled")
         Tick(Defender.startList, "CuApp", True)
         Same(Command, GetRun(Registry.CurrentUser, "CuApp"), "enabled again")
-        Check(GetValue(Registry.CurrentUser, CuBackup, "CuApp") Is Nothing, "disabled copy gone")
+        Check(Read(Registry.CurrentUser, CuBackup, "CuApp") Is Nothing, "disabled copy gone")
         ' A Winlogon shell command.
         Tick(Defender.startList, "other.exe", False)
-        Same("explorer.exe", GetValue(Registry.LocalMachine, Winlogon, "Shell"))
-        Same("other.exe", GetValue(Registry.CurrentUser, "Software\Startup Defender\WinLog", "other.exe"))
+        Same("explorer.exe", Read(Registry.LocalMachine, Winlogon, "Shell"))
+        Same("other.exe", Read(Registry.CurrentUser, "Software\Startup Defender\WinLog", "other.exe"))
         Defender.RefreshAll()
         Tick(Defender.startList, "other.exe", True)
-        Same("explorer.exe other.exe", GetValue(Registry.LocalMachine, Winlogon, "Shell"))
-        Check(GetValue(Registry.CurrentUser, "Software\Startup Defender\WinLog", "other.exe") Is Nothing, "shell record gone")
+        Same("explorer.exe other.exe", Read(Registry.LocalMachine, Winlogon, "Shell"))
+        Check(Read(Registry.CurrentUser, "Software\Startup Defender\WinLog", "other.exe") Is Nothing, "shell record gone")
         ' An Auto Block filter.
         Tick(Defender.startList, "evil.exe", False)
-        Same("0", GetValue(Registry.LocalMachine, "SOFTWARE\Drasara\AutoBlock\evil.exe", "Enabled"))
+        Same("0", Read(Registry.LocalMachine, "SOFTWARE\Drasara\AutoBlock\evil.exe", "Enabled"))
         Application.DoEvents()
         Tick(Defender.startList, "evil.exe", True)
-        Same("1", GetValue(Registry.LocalMachine, "SOFTWARE\Drasara\AutoBlock\evil.exe", "Enabled"))
+        Same("1", Read(Registry.LocalMachine, "SOFTWARE\Drasara\AutoBlock\evil.exe", "Enabled"))
         Check(Dialogs.Seen.Count = 0, "no error message: " & String.Join("; ", Dialogs.Seen))
     End Sub
 
@@ -414,7 +387,7 @@ Public Module JobTests
             MW.Allow.PerformClick()
             Check(Not MW.Visible And GetRun(Registry.CurrentUser, "Sneaky") IsNot Nothing, "allowed")
             ' An entry matching an enabled Auto Block filter is removed without asking.
-            AddAutoBlock("evil.exe", "1")
+            AutoBlock("evil.exe", "1")
             Defender.RefreshAll()
             SetRun(Registry.CurrentUser, "Evil", "C:\Tools\evil.exe")
             Check(WaitFor(Function() GetRun(Registry.CurrentUser, "Evil") Is Nothing), "blocked")
@@ -547,7 +520,7 @@ Public Module JobTests
             R.RegisterButton.PerformClick()
             R.KeyBox.Text = "NOT-A-KEY"
             R.RegisterButton.PerformClick()
-            Same("NOT-A-KEY", GetValue(Registry.CurrentUser, Key, "Registered"))
+            Same("NOT-A-KEY", Read(Registry.CurrentUser, Key, "Registered"))
             Check(Dialogs.Seen(0).Contains("Type your registration key") And Dialogs.Seen(1).Contains("was saved") And Not R.Visible, "register messages")
         Finally
             Registry.CurrentUser.DeleteSubKeyTree(Key, False)

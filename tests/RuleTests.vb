@@ -19,19 +19,6 @@ Public Module RuleTests
         End Get
     End Property
 
-    Private Sub Put(ByVal Hive As RegistryKey, ByVal Key As String, ByVal Name As String, ByVal Data As String)
-        Dim k As RegistryKey = Hive.CreateSubKey(Key)
-        k.SetValue(Name, Data)
-        k.Close()
-    End Sub
-
-    Private Function Read(ByVal Hive As RegistryKey, ByVal Key As String, ByVal Name As String) As Object
-        Dim k As RegistryKey = Hive.OpenSubKey(Key)
-        If k Is Nothing Then Return Nothing
-        Read = k.GetValue(Name)
-        k.Close()
-    End Function
-
     Private Function ShellValue() As String
         Return CStr(Read(Registry.LocalMachine, WinlogonKey, "Shell"))
     End Function
@@ -41,24 +28,9 @@ Public Module RuleTests
         Defender.RefreshAll()
     End Sub
 
-    Private Function GroupOf(ByVal List As ListView, ByVal Name As String) As Integer
-        Dim r As ListViewItem = Row(List, Name)
-        Check(r IsNot Nothing, "no row " & Name)
-        Return List.Groups.IndexOf(r.Group)
-    End Function
-
     Private Sub Delete(ByVal Name As String)
         SelectRow(Defender.startList, Name)
         Defender.DeleteToolStripMenuItem1.PerformClick()
-    End Sub
-
-    ''' <summary>An Auto Block filter as MonitorWin's Always block writes it.</summary>
-    Private Sub AutoBlock(ByVal FileName As String, ByVal Enabled As String)
-        Dim k As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Drasara\AutoBlock\" & FileName)
-        k.SetValue("PathToFile", "C:\p\" & FileName)
-        k.SetValue("NameToFilter", FileName)
-        k.SetValue("Enabled", Enabled)
-        k.Close()
     End Sub
 
     ''' <summary>Takes the Run keys as they are now as the monitor's baseline.</summary>
