@@ -71,7 +71,7 @@ Partial Public Class Form1
             ' Reached only when no hive matched, meaning the entry is a Start Menu shortcut rather
             ' than a registry value.
             If InStr(wlist.Items(SelIndex).SubItems(2).Text, "CurrentUser") Then
-                Create.StartPlace.Text = "Start Menu : CURRENT USER"
+                Create.StartPlace.Text = "Start menu: CURRENT USER"
                 Create.ShowDialog()
                 Exit Sub
             ElseIf InStr(wlist.Items(SelIndex).SubItems(2).Text, "AllUsers") Then

@@ -252,6 +252,13 @@ Public Module JobTests
         Same("Save Edit|Registry: HKEY_CURRENT_USER\Run\|EdApp|C:\Tools\old.exe", Shown)
         Same("C:\Tools\new.exe ", GetRun(Registry.CurrentUser, "EdApp2"))
         Check(GetRun(Registry.CurrentUser, "EdApp") Is Nothing, "old entry deleted")
+        ' A user's startup-folder shortcut opens on its own place (its row as GetStartup adds it).
+        Dim Lnk As ListViewItem = Defender.startList.Items.Add("tool.lnk")
+        Lnk.SubItems.Add("C:\Tools\tool.exe") : Lnk.SubItems.Add("CurrentUser") : Lnk.SubItems.Add("C:\Users\me\Startup\tool.lnk")
+        SelectRow(Defender.startList, "tool.lnk")
+        Dialogs.Answer(New Action(Of Form)(Sub(f) Shown = CStr(CType(f, Create).StartPlace.SelectedItem)))
+        Defender.ToolStripButton30.PerformClick()
+        Same("Start menu: CURRENT USER", Shown)
     End Sub
 
     Public Sub Test09_Search()
