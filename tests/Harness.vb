@@ -207,6 +207,10 @@ Public Module Dialogs
                 Dim TextField As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 If TextField IsNot Nothing Then
                     Seen.Add(CStr(TextField.GetValue(f)))
+                    ' Mono leaves a message box undisposed and owned by the window that was active;
+                    ' finalized at the exit, it lays that window out with its fonts already freed
+                    ' and the process fails. Without an owner it leaves the window alone.
+                    f.Owner = Nothing
                     ' Mono's message box buttons carry no DialogResult; the form's own ends it.
                     f.DialogResult = CType(Reply, DialogResult)
                     Exit Sub
