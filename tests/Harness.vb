@@ -11,16 +11,23 @@ Imports Startup_Defender
 ''' </summary>
 Public Module Harness
 
+    Public Const RunKey As String = "Software\Microsoft\Windows\CurrentVersion\Run"
+    Public Const WinlogonKey As String = "SOFTWARE\Microsoft\Windows NT\CurrentVersion\Winlogon"
     Private Passed, Failed As Integer
     Private Mode As String = ""
 
     Public Sub Main(ByVal Args As String())
         If Args.Length > 0 Then Mode = Args(0)
         FreshWindows.Apply()
-        IO.File.Delete(Application.ExecutablePath & "ban.se")
+        IO.File.Delete(BanFile)
         AddHandler Application.Idle, AddressOf FirstIdle
         Global.Startup_Defender.My.MyProject.Application.Run(Args)
     End Sub
+
+    ' The program's ban file, beside the program.
+    Public Function BanFile() As String
+        Return Application.ExecutablePath & "ban.se"
+    End Function
 
     Public ReadOnly Property Defender As Form1
         Get
@@ -80,9 +87,9 @@ Public Module Harness
         Next
         Registry.Users.DeleteSubKeyTree(".DEFAULT\Software\Microsoft\Windows\CurrentVersion\Run", False)
         FreshWindows.Apply()
-        Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows NT\CurrentVersion\Winlogon").SetValue("Shell", "explorer.exe")
-        Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Run").Close()
-        Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run").Close()
+        Registry.LocalMachine.CreateSubKey(WinlogonKey).SetValue("Shell", "explorer.exe")
+        Registry.CurrentUser.CreateSubKey(RunKey).Close()
+        Registry.LocalMachine.CreateSubKey(RunKey).Close()
         Defender.TextBox10.Text = ""
         Defender.RefreshAll()
         Defender.ListView1.Items.Clear()
@@ -93,16 +100,11 @@ Public Module Harness
     End Sub
 
     Public Sub SetRun(ByVal Hive As RegistryKey, ByVal Name As String, ByVal Command As String)
-        Dim k As RegistryKey = Hive.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
-        k.SetValue(Name, Command)
-        k.Close()
+        Put(Hive, RunKey, Name, Command)
     End Sub
 
     Public Function GetRun(ByVal Hive As RegistryKey, ByVal Name As String) As Object
-        Dim k As RegistryKey = Hive.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
-        If k Is Nothing Then Return Nothing
-        GetRun = k.GetValue(Name)
-        k.Close()
+        Return Read(Hive, RunKey, Name)
     End Function
 
     Public Sub Put(ByVal Hive As RegistryKey, ByVal Key As String, ByVal Name As String, ByVal Data As String)

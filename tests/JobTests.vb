@@ -6,17 +6,11 @@ Imports StartupDefender.Tests.Harness
 ''' <summary>One test for each job in JOBS.md, through Form1 as My.Application runs it.</summary>
 Public Module JobTests
 
-    Private Const RunKey As String = "Software\Microsoft\Windows\CurrentVersion\Run"
-    Private Const Winlogon As String = "SOFTWARE\Microsoft\Windows NT\CurrentVersion\Winlogon"
     Private Const CuBackup As String = "Software\Startup Defender\HKEY_CURRENT_USER\" & RunKey
 
     ' The program's own exe as a Windows path ("\tmp\...\StartupDefender.exe"); MONO_IOMAP maps it.
     Private Function ProgramExe() As String
         Return IO.Path.Combine(Application.StartupPath, "StartupDefender.exe").Replace("/", "\")
-    End Function
-
-    Private Function BanFile() As String
-        Return Application.ExecutablePath & "ban.se"
     End Function
 
     ' Raises a control's event through its protected On... method, as Windows Forms does.
@@ -102,7 +96,7 @@ Public Module JobTests
             SetRun(Registry.CurrentUser, "CuApp", "C:\Tools\cu.exe /s")
             Put(Registry.CurrentUser, "Software\Microsoft\Windows\CurrentVersion\RunOnce", "CuOnce", "C:\Tools\cuonce.exe")
             Put(Registry.Users, ".DEFAULT\" & RunKey, "DefApp", "C:\Tools\def.exe")
-            Put(Registry.LocalMachine, Winlogon, "Shell", "explorer.exe other.exe")
+            Put(Registry.LocalMachine, WinlogonKey, "Shell", "explorer.exe other.exe")
             Put(Registry.CurrentUser, CuBackup, "OffApp", "C:\Tools\off.exe")
             AutoBlock("evil.exe", "1")
             Defender.refreshit.PerformClick()
@@ -118,7 +112,7 @@ Public Module JobTests
             Check(Row(Defender.startList, "LmApp").Checked And Not Row(Defender.startList, "OffApp").Checked, "disabled entry unticked")
             Check(Row(Defender.startList, "evil.exe").Checked And Defender.ListBox1.Items.Contains("evil.exe"), "enabled filter")
             ' Refresh (ToolStripButton11) follows a removal.
-            Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True).DeleteValue("LmApp")
+            Registry.LocalMachine.OpenSubKey(RunKey, True).DeleteValue("LmApp")
             Defender.ToolStripButton11.PerformClick()
             Check(Row(Defender.startList, "LmApp") Is Nothing, "refreshed")
         Finally
@@ -151,7 +145,7 @@ Public Module JobTests
         ' A registry value keeps its whole command through disable and enable.
         Dim Command As String = """C:\Program Files\Cu\cu.exe"" /min"
         SetRun(Registry.CurrentUser, "CuApp", Command)
-        Put(Registry.LocalMachine, Winlogon, "Shell", "explorer.exe other.exe")
+        Put(Registry.LocalMachine, WinlogonKey, "Shell", "explorer.exe other.exe")
         AutoBlock("evil.exe", "1")
         Defender.RefreshAll()
         Tick(Defender.startList, "CuApp", False)
@@ -162,11 +156,11 @@ Public Module JobTests
         Check(Read(Registry.CurrentUser, CuBackup, "CuApp") Is Nothing, "disabled copy gone")
         ' A Winlogon shell command.
         Tick(Defender.startList, "other.exe", False)
-        Same("explorer.exe", Read(Registry.LocalMachine, Winlogon, "Shell"))
+        Same("explorer.exe", Read(Registry.LocalMachine, WinlogonKey, "Shell"))
         Same("other.exe", Read(Registry.CurrentUser, "Software\Startup Defender\WinLog", "other.exe"))
         Defender.RefreshAll()
         Tick(Defender.startList, "other.exe", True)
-        Same("explorer.exe other.exe", Read(Registry.LocalMachine, Winlogon, "Shell"))
+        Same("explorer.exe other.exe", Read(Registry.LocalMachine, WinlogonKey, "Shell"))
         Check(Read(Registry.CurrentUser, "Software\Startup Defender\WinLog", "other.exe") Is Nothing, "shell record gone")
         ' An Auto Block filter.
         Tick(Defender.startList, "evil.exe", False)

@@ -7,9 +7,7 @@ Imports StartupDefender.Tests.Harness
 ''' <summary>The rules the jobs rest on, one test per group of related cases.</summary>
 Public Module RuleTests
 
-    Private Const RunKey As String = "Software\Microsoft\Windows\CurrentVersion\Run"
     Private Const HuRunKey As String = ".DEFAULT\Software\Microsoft\Windows\CurrentVersion\Run"
-    Private Const WinlogonKey As String = "SOFTWARE\Microsoft\Windows NT\CurrentVersion\Winlogon"
     Private Const WinLogKey As String = "Software\Startup Defender\WinLog"
     Private Const Store As String = "Software\Startup Defender\"
 
@@ -114,20 +112,20 @@ Public Module RuleTests
         Dim Lm As ListViewItem = Row(Defender.startList, "LmApp")
         Defender.Disable(Defender.startList, Lm.Index)
         Check(Read(Registry.CurrentUser, Store & "HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Run", "LmApp") Is Nothing, "store copy deleted")
-        Check(Read(Registry.LocalMachine, "SOFTWARE\Microsoft\Windows\CurrentVersion\Run", "LmApp") Is Nothing, "nothing written to HKLM")
+        Check(Read(Registry.LocalMachine, RunKey, "LmApp") Is Nothing, "nothing written to HKLM")
     End Sub
 
     ' ---------------------------------------------------------------- DeleteIt
 
     Public Sub TestDeleteItRegistryBranches()
-        Put(Registry.LocalMachine, "SOFTWARE\Microsoft\Windows\CurrentVersion\Run", "LmDel", "C:\p\lm.exe")
+        Put(Registry.LocalMachine, RunKey, "LmDel", "C:\p\lm.exe")
         Put(Registry.LocalMachine, "SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce", "OnceDel", "C:\p\once.exe")
         Put(Registry.Users, HuRunKey, "HuDel", "C:\p\hu.exe")
         SetRun(Registry.CurrentUser, "CuOff", "C:\p\off.exe")
         Defender.RefreshAll()
         ' Ticked rows: the hive follows column 3.
         Delete("LmDel")
-        Check(Read(Registry.LocalMachine, "SOFTWARE\Microsoft\Windows\CurrentVersion\Run", "LmDel") Is Nothing, "HKLM value deleted")
+        Check(Read(Registry.LocalMachine, RunKey, "LmDel") Is Nothing, "HKLM value deleted")
         Delete("HuDel")
         Check(Read(Registry.Users, HuRunKey, "HuDel") Is Nothing, "HKU value deleted")
         Check(Row(Defender.startList, "HuDel") Is Nothing, "list refreshed")
@@ -391,7 +389,6 @@ Public Module RuleTests
     End Sub
 
     Public Sub TestBanFile()
-        Dim BanFile As String = Application.ExecutablePath & "ban.se"
         Dim Sleeper As Process = Process.Start("sleep", "60")
         Dim Tail As Process = Process.Start("tail", "-f /dev/null")
         Try
