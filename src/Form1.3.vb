@@ -518,6 +518,11 @@ Partial Public Class Form1
     End Sub
 
     Sub GoogleIt(ByVal GWhat As String)
+        ' Off Windows the URL goes to the desktop's opener, xdg-open, as its one argument.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """http://www.google.com.au/search?q=" & GWhat & """")
+            Exit Sub
+        End If
         System.Diagnostics.Process.Start("http://www.google.com.au/search?q=" & GWhat)
     End Sub
 

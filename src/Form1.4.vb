@@ -580,6 +580,11 @@ TimerRestart:
     End Sub
 
     Private Sub ExploreProgramLocationToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExploreProgramLocationToolStripMenuItem.Click
+        ' Off Windows the desktop's file manager, through xdg-open, stands in for Explorer.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """" & IO.Path.GetDirectoryName(FileDirectory) & """")
+            Exit Sub
+        End If
         ' The path is wrapped in quotes so a path with spaces reaches /select as one argument.
         Shell("Explorer /N,/select,""" & FileDirectory & """", AppWinStyle.MaximizedFocus)
     End Sub
@@ -595,6 +600,10 @@ TimerRestart:
     ''' </summary>
     Public Shared Sub ShowPropertiesDialog(ByVal Path As String)
         If IO.File.Exists(Path) Or IO.Directory.Exists(Path) Then
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                MsgBox("The properties sheet needs the Windows shell.", MsgBoxStyle.Exclamation)
+                Exit Sub
+            End If
             Dim SEI As New SHELLEXECUTEINFO
             With SEI
                 ' cbSize must hold the structure size for ShellExecuteEx to accept the structure.

@@ -284,13 +284,22 @@ Public Module JobTests
         Same(3, Dialogs.Seen.Where(Function(s) s.StartsWith("Select an item")).Count())
         ' The search term follows the pick in each list.
         SetRun(Registry.LocalMachine, "GoA", "C:\Tools\a.exe")
-        SetRun(Registry.LocalMachine, "GoB", "C:\Tools\b.exe")
+        SetRun(Registry.LocalMachine, "Go B", "C:\Tools\b.exe")
         Defender.RefreshAll()
-        SelectRow(Defender.startList, "GoB")
+        SelectRow(Defender.startList, "Go B")
         Raise(Defender.startList, "OnMouseUp", Mouse())
-        Same("GoB", Defender.GoogleItem)
+        Same("Go B", Defender.GoogleItem)
+        ' The URL goes to the desktop's opener as one argument: here a script that notes them.
+        Dim Bin As String = IO.Path.Combine(IO.Path.GetTempPath(), "opener")
+        IO.Directory.CreateDirectory(Bin)
+        IO.File.WriteAllText(Bin & "/xdg-open", "#!/bin/sh" & vbLf & "printf '%s|' ""$#"" ""$@"" > """ & Bin & "/a"" && mv """ & Bin & "/a"" """ & Bin & "/args""" & vbLf)
+        Process.Start("chmod", "+x """ & Bin & "/xdg-open""").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", Bin & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Defender.ToolStripButton15.PerformClick()
+        Check(WaitFor(Function() IO.File.Exists(Bin & "/args")), "opener started")
+        Same("1|http://www.google.com.au/search?q=Go B|", IO.File.ReadAllText(Bin & "/args"))
         ' The one search result is not startList's first row.
-        Dim Found As String = If(Defender.startList.Items(0).Text = "GoA", "GoB", "GoA")
+        Dim Found As String = If(Defender.startList.Items(0).Text = "GoA", "Go B", "GoA")
         Defender.TextBox10.Text = Found
         SelectRow(Defender.ListView5, Found)
         Raise(Defender.ListView5, "OnMouseUp", Mouse())
