@@ -80,6 +80,8 @@ Public Class Create
                 Exit Sub
             End If
             Dim objShell As WshShell = New WshShell
+            ' The place and name of the entry written below, to tell it from the one edited.
+            Dim Written As String = ""
             ' With no startup type chosen, SelectedItem is Nothing and this throws, so the Catch
             ' block reports the error and nothing is written.
             Dim Selected As String = StartPlace.SelectedItem.ToString
@@ -88,12 +90,16 @@ Public Class Create
                     ' The value is the target path, a space, then the arguments. With no arguments
                     ' it still ends in a space, for example "C:\Windows\Notepad.exe ".
                     SaveSettingString(Global.Microsoft.Win32.Registry.LocalMachine, "SOFTWARE\Microsoft\Windows\CurrentVersion\" & DelayedStart, TextBox6.Text, TextBox4.Text & " " & TextBox8.Text, SaveStringType.REG_SZ)
+                    Written = "HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\" & DelayedStart & "\" & TextBox6.Text
                 Case "Registry: HKEY_LOCAL_MACHINE\RunOnce\"
                     SaveSettingString(Global.Microsoft.Win32.Registry.LocalMachine, "SOFTWARE\Microsoft\Windows\CurrentVersion\" & DelayedStart & "Once", TextBox6.Text, TextBox4.Text & " " & TextBox8.Text, SaveStringType.REG_SZ)
+                    Written = "HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\" & DelayedStart & "Once\" & TextBox6.Text
                 Case "Registry: HKEY_CURRENT_USER\Run\"
                     SaveSettingString(Global.Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Windows\CurrentVersion\" & DelayedStart, TextBox6.Text, TextBox4.Text & " " & TextBox8.Text, SaveStringType.REG_SZ)
+                    Written = "HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\" & DelayedStart & "\" & TextBox6.Text
                 Case "Registry: HKEY_CURRENT_USER\RunOnce\"
                     SaveSettingString(Global.Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Windows\CurrentVersion\" & DelayedStart & "Once", TextBox6.Text, TextBox4.Text & " " & TextBox8.Text, SaveStringType.REG_SZ)
+                    Written = "HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\" & DelayedStart & "Once\" & TextBox6.Text
                 Case "Start menu: ALL USERS"
                     Dim appiconpath
                     If TextBox6.Text = "" Then Exit Sub
@@ -120,7 +126,8 @@ Public Class Create
                         appiconpath = Application.StartupPath & "\AllUsers\"
                     End If
                     Dim oLink As IWshRuntimeLibrary.IWshShortcut
-                    oLink = CType(objShell.CreateShortcut(appiconpath & TextBox6.Text), IWshRuntimeLibrary.IWshShortcut)
+                    Written = appiconpath & TextBox6.Text
+                    oLink = CType(objShell.CreateShortcut(Written), IWshRuntimeLibrary.IWshShortcut)
                     oLink.IconLocation = TextBox4.Text
                     oLink.TargetPath = TextBox4.Text
                     oLink.Arguments = TextBox8.Text
@@ -151,7 +158,8 @@ Public Class Create
                     End If
 
                     Dim oLink As IWshRuntimeLibrary.IWshShortcut
-                    oLink = CType(objShell.CreateShortcut(startupfolder & "\" & TextBox6.Text), IWshRuntimeLibrary.IWshShortcut)
+                    Written = startupfolder & "\" & TextBox6.Text
+                    oLink = CType(objShell.CreateShortcut(Written), IWshRuntimeLibrary.IWshShortcut)
                     oLink.IconLocation = TextBox4.Text
                     oLink.TargetPath = TextBox4.Text
                     oLink.Arguments = TextBox8.Text
@@ -159,12 +167,20 @@ Public Class Create
             End Select
 
             ' The new entry is written before the old one is deleted. If the write throws,
-            ' execution jumps to Catch and the old entry survives.
+            ' execution jumps to Catch and the old entry survives. An edit that kept the name and
+            ' place has just overwritten the old entry, so nothing is deleted.
+            Dim Kept As Boolean = False
             If Form1.EditIt = True Then
+                With If(Form1.ListView5.Focused, Form1.ListView5, Form1.startList).Items(CInt(Pos))
+                    Kept = LCase(Written) = LCase(.SubItems(3).Text) Or LCase(Written) = LCase(.SubItems(3).Text & .SubItems(2).Text & "\" & .Text)
+                End With
+            End If
+            If Form1.EditIt = True And Not Kept Then
                 Form1.EditIt = False
                 Form1.SelIndex = Pos
                 Form1.DeleteIt()
             Else
+                Form1.EditIt = False
                 ' A new entry only needs Form1's lists rebuilt from the registry and the start
                 ' menu.
                 Form1.RefreshAll()

@@ -31,11 +31,11 @@ Partial Public Class Form1
                     NewRow.Group = ListView5.Groups.Item(4)
                 Else
                     ' Checks run in order, so a location containing "local" wins over "current" or
-                    ' "menu"; a location matching none is left without a group.
+                    ' "menu"; HKU .DEFAULT rows go with HKCU, as in startList.
                     If InStr(LCase(startList.Items.Item(I).SubItems(3).Text), "local") >= 1 Then
                         NewRow.Group = ListView5.Groups.Item(0)
                     Else
-                        If InStr(LCase(startList.Items.Item(I).SubItems(3).Text), "current") >= 1 Then
+                        If InStr(LCase(startList.Items.Item(I).SubItems(3).Text), "current") >= 1 Or InStr(LCase(startList.Items.Item(I).SubItems(3).Text), "hkey_user\") >= 1 Then
                             NewRow.Group = ListView5.Groups.Item(1)
                         Else
                             If InStr(LCase(startList.Items.Item(I).SubItems(3).Text), "menu") >= 1 Then

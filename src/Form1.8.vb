@@ -351,6 +351,13 @@ Partial Public Class Form1
                         End If
 
 
+                    ElseIf InStr(item.SubItems(3).Text, "HKEY_") = 1 And InStr(item.SubItems(2).Text, "Startup Defender") = 0 Then
+                        ' A row saved while enabled holds its own key: its saved command goes back
+                        ' there, and a disabled copy of it, if any, is removed.
+                        GetRootKeyAndPath("My Computer\" & Replace(item.SubItems(3).Text, "HKEY_USER\", "HKEY_USERS\") & item.SubItems(2).Text, RootKey, strPath)
+                        SaveSettingString(RootKey, strPath, item.Text, item.SubItems(1).Text, SaveStringType.REG_SZ)
+                        Dim Copy As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Startup Defender\" & item.SubItems(3).Text & item.SubItems(2).Text, True)
+                        If Not Copy Is Nothing Then Copy.DeleteValue(item.Text, False)
                     Else
 
                         ReEnable(startList, item.Index)

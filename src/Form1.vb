@@ -457,7 +457,7 @@ theend:
                             StartupGroupc = startList.Groups.Item(2)
                             lvitem.Group = StartupGroupc
                             Rootz = "HKEY_LOCAL_MACHINE\"
-                            lvitem.SubItems.Add(l)
+                            lvitem.SubItems.Add(Rootz)
                         Else
                         End If
                     Next c

@@ -98,6 +98,7 @@ Public Module JobTests
             Put(Registry.Users, ".DEFAULT\" & RunKey, "DefApp", "C:\Tools\def.exe")
             Put(Registry.LocalMachine, WinlogonKey, "Shell", "explorer.exe other.exe")
             Put(Registry.CurrentUser, CuBackup, "OffApp", "C:\Tools\off.exe")
+            Put(Registry.CurrentUser, "Software\Startup Defender\WinLog", "offsh.exe", "offsh.exe")
             AutoBlock("evil.exe", "1")
             Defender.refreshit.PerformClick()
             For Each Name As String In {"LmApp", "LmOnce", "LmOnceEx", "LmService", "LmWow"}
@@ -108,6 +109,8 @@ Public Module JobTests
             Next
             Same(2, GroupOf(Defender.startList, "explorer.exe"))
             Same(2, GroupOf(Defender.startList, "other.exe"))
+            Same(2, GroupOf(Defender.startList, "offsh.exe"))
+            Same("offsh.exe|HKEY_LOCAL_MACHINE\", Row(Defender.startList, "offsh.exe").SubItems(1).Text & "|" & Row(Defender.startList, "offsh.exe").SubItems(3).Text, "disabled shell row")
             Same(4, GroupOf(Defender.startList, "evil.exe"))
             Check(Row(Defender.startList, "LmApp").Checked And Not Row(Defender.startList, "OffApp").Checked, "disabled entry unticked")
             Check(Row(Defender.startList, "evil.exe").Checked And Defender.ListBox1.Items.Contains("evil.exe"), "enabled filter")
@@ -246,6 +249,15 @@ Public Module JobTests
         Same("Save Edit|Registry: HKEY_CURRENT_USER\Run\|EdApp|C:\Tools\old.exe", Shown)
         Same("C:\Tools\new.exe ", GetRun(Registry.CurrentUser, "EdApp2"))
         Check(GetRun(Registry.CurrentUser, "EdApp") Is Nothing, "old entry deleted")
+        ' Keep the name and place, change only the target: the entry stays, retargeted.
+        SelectRow(Defender.startList, "EdApp2")
+        Dialogs.Answer(New Action(Of Form)(Sub(f)
+                                               CType(f, Create).TextBox4.Text = "C:\Tools\new2.exe"
+                                               CType(f, Create).Button4.PerformClick()
+                                           End Sub))
+        Defender.ToolStripButton30.PerformClick()
+        Same("C:\Tools\new2.exe ", GetRun(Registry.CurrentUser, "EdApp2"))
+        Check(Row(Defender.startList, "EdApp2") IsNot Nothing, "still listed")
         ' A user's startup-folder shortcut opens on its own place (its row as GetStartup adds it).
         Dim Lnk As ListViewItem = Defender.startList.Items.Add("tool.lnk")
         Lnk.SubItems.Add("C:\Tools\tool.exe") : Lnk.SubItems.Add("CurrentUser") : Lnk.SubItems.Add("C:\Users\me\Startup\tool.lnk")
@@ -259,10 +271,15 @@ Public Module JobTests
         SetRun(Registry.CurrentUser, "FindA", "C:\Tools\a.exe")
         SetRun(Registry.CurrentUser, "FindB", "C:\Tools\b.exe")
         SetRun(Registry.CurrentUser, "Other", "C:\Tools\o.exe")
+        Put(Registry.Users, ".DEFAULT\" & RunKey, "FindHu", "C:\Tools\h.exe")
         Defender.RefreshAll()
         Defender.TextBox10.Text = "find"
-        Same(2, Defender.ListView5.Items.Count)
+        Same(3, Defender.ListView5.Items.Count)
         Same(1, GroupOf(Defender.ListView5, "FindA"))
+        ' An HKU .DEFAULT entry sits with HKCU, as in the main list, and unticks there.
+        Same(1, GroupOf(Defender.ListView5, "FindHu"))
+        Tick(Defender.ListView5, "FindHu", False)
+        Check(Read(Registry.Users, ".DEFAULT\" & RunKey, "FindHu") Is Nothing, "HKU entry unticked in results")
         Tick(Defender.ListView5, "FindA", False)
         Check(GetRun(Registry.CurrentUser, "FindA") Is Nothing, "unticked in results")
         SelectRow(Defender.ListView5, "FindB")
@@ -357,6 +374,7 @@ Public Module JobTests
         Dim ListFile As String = Application.ExecutablePath & "list.se"
         SetRun(Registry.CurrentUser, "KeepMe", "C:\Tools\keep.exe")
         SetRun(Registry.CurrentUser, "OffMe", "C:\Tools\off.exe")
+        SetRun(Registry.LocalMachine, "LmMe", "C:\Tools\lm.exe /bg")
         Defender.RefreshAll()
         Tick(Defender.startList, "OffMe", False)
         Defender.RefreshAll()
@@ -364,6 +382,9 @@ Public Module JobTests
             Defender.ToolStripButton19.PerformClick()
             Check(IO.File.Exists(ListFile), "list saved")
             SetRun(Registry.CurrentUser, "Later", "C:\Tools\later.exe")
+            ' Saved while enabled, then deleted and disabled.
+            Registry.LocalMachine.OpenSubKey(RunKey, True).DeleteValue("LmMe")
+            Tick(Defender.startList, "KeepMe", False)
             Defender.ToolStripButton20.PerformClick()
             Check(Row(Defender.startList, "Later") Is Nothing, "saved list shown")
             Same(1, GroupOf(Defender.startList, "KeepMe"))
@@ -372,10 +393,14 @@ Public Module JobTests
             Check(Defender.startList.Items.Cast(Of ListViewItem).All(Function(i) i.Checked) And Defender.Button2.Text = "Deselect All", "all ticked")
             Defender.Button2.PerformClick()
             Check(Defender.startList.Items.Cast(Of ListViewItem).All(Function(i) Not i.Checked) And Defender.Button2.Text = "Select All", "all unticked")
-            Row(Defender.startList, "OffMe").Checked = True
+            For Each Name As String In {"OffMe", "KeepMe", "LmMe"}
+                Row(Defender.startList, Name).Checked = True
+            Next
             Defender.Button1.PerformClick()
             Same("C:\Tools\off.exe", GetRun(Registry.CurrentUser, "OffMe"), "ticked row enabled")
-            Same("C:\Tools\keep.exe", GetRun(Registry.CurrentUser, "KeepMe"), "unticked row left")
+            Same("C:\Tools\keep.exe", GetRun(Registry.CurrentUser, "KeepMe"), "saved enabled row enabled")
+            Check(Read(Registry.CurrentUser, CuBackup, "KeepMe") Is Nothing, "its disabled copy removed")
+            Same("C:\Tools\lm.exe /bg", GetRun(Registry.LocalMachine, "LmMe"), "saved enabled row restored")
         Finally
             Defender.Button3.PerformClick()
             IO.File.Delete(ListFile)

@@ -434,7 +434,6 @@ Public Module RuleTests
         SetRun(Registry.LocalMachine, "FindLm", "C:\p\lm.exe")
         SetRun(Registry.CurrentUser, "FindCu", "C:\p\cu.exe")
         SetRun(Registry.CurrentUser, "FindOff", "C:\p\off.exe")
-        Put(Registry.Users, HuRunKey, "FindHu", "C:\p\hu.exe")
         AutoBlock("findab.exe", "1")
         SetShell("explorer.exe C:\p\findsh.exe")
         Tick(Defender.startList, "FindOff", False)
@@ -448,13 +447,12 @@ Public Module RuleTests
         Try
             Defender.TextBox10.Text = "FIND"
             Dim L As ListView = Defender.ListView5
-            Same(7, L.Items.Count, "every name containing the text, any case")
+            Same(6, L.Items.Count, "every name containing the text, any case")
             Same(0, GroupOf(L, "FindLm"))
             Same(1, GroupOf(L, "FindCu"))
             Same(4, GroupOf(L, "findab.exe"), "empty column 2")
             Same(0, GroupOf(L, "findsh.exe"), "local wins")
             Same(3, GroupOf(L, "FindLnk.lnk"), "menu")
-            Same(-1, GroupOf(L, "FindHu"), "no match, no group")
             Same(1, GroupOf(L, "FindOff"))
             Check(Row(L, "FindCu").Checked, "ticked stays ticked")
             Check(Not Row(L, "FindOff").Checked, "unticked stays unticked")
