@@ -287,7 +287,7 @@ Partial Public Class Form1
         If Trim(ListView6.Items(ServSelIndex).SubItems(0).Text) = "" Then
             Exit Sub
         End If
-        ServicesState("Start", ListView6.Items(ServSelIndex).SubItems(0).Text)
+        ServicesState("Start", ListView6.Items(ServSelIndex).SubItems(1).Text)
         Dim z As Integer = ServSelIndex
         LoadServices()
     End Sub
@@ -295,7 +295,7 @@ Partial Public Class Form1
         If Trim(ListView6.Items(ServSelIndex).SubItems(0).Text) = "" Then
             Exit Sub
         End If
-        ServicesState("Pause", ListView6.Items(ServSelIndex).SubItems(0).Text)
+        ServicesState("Pause", ListView6.Items(ServSelIndex).SubItems(1).Text)
         Dim z As Integer = ServSelIndex
         LoadServices()
     End Sub
@@ -303,7 +303,7 @@ Partial Public Class Form1
         If Trim(ListView6.Items(ServSelIndex).SubItems(0).Text) = "" Then
             Exit Sub
         End If
-        ServicesState("Resume", ListView6.Items(ServSelIndex).SubItems(0).Text)
+        ServicesState("Resume", ListView6.Items(ServSelIndex).SubItems(1).Text)
         Dim z As Integer = ServSelIndex
         LoadServices()
     End Sub
@@ -311,7 +311,7 @@ Partial Public Class Form1
         If Trim(ListView6.Items(ServSelIndex).SubItems(0).Text) = "" Then
             Exit Sub
         End If
-        ServicesState("Stop", ListView6.Items(ServSelIndex).SubItems(0).Text)
+        ServicesState("Stop", ListView6.Items(ServSelIndex).SubItems(1).Text)
         Dim z As Integer = ServSelIndex
         LoadServices()
     End Sub

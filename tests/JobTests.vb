@@ -31,7 +31,7 @@ Public Module JobTests
         Return p.ExitCode
     End Function
 
-    ' Puts rows in the Services list (no services here) and returns it.
+    ' Puts rows of its own in the Services list and returns it.
     Private Function FillServices(ByVal ParamArray Rows As String()()) As ListView
         Dim L As ListView = Defender.ListView6
         L.Items.Clear()
@@ -486,18 +486,45 @@ Public Module JobTests
         End Try
     End Sub
 
-    Public Sub Test19_ServicesSort()
-        ' No services here; the tab's column sort runs on rows put in ListView6.
-        Dim L As ListView = FillServices({"Beta", "10"}, {"alpha", "9"}, {"Gamma", "100"})
-        Dim Names As Func(Of String) = Function() String.Join(",", L.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
-        Raise(L, "OnColumnClick", New ColumnClickEventArgs(0))
-        Dim First As String = Names()
-        Check(First = "alpha,Beta,Gamma" Or First = "Gamma,Beta,alpha", "text sort: " & First)
-        Raise(L, "OnColumnClick", New ColumnClickEventArgs(0))
-        Check(Names() <> First And (Names() = "alpha,Beta,Gamma" Or Names() = "Gamma,Beta,alpha"), "reversed: " & Names())
-        Raise(L, "OnColumnClick", New ColumnClickEventArgs(1))
-        Check(Names() = "alpha,Beta,Gamma" Or Names() = "Gamma,Beta,alpha", "number sort: " & Names())
-        L.Items.Clear()
+    ' A service of the test's own, as Windows keeps it.
+    Private Sub AddService(ByVal Name As String, ByVal Display As String, ByVal Type As Integer, ByVal Start As Integer)
+        Dim k As RegistryKey = Registry.LocalMachine.CreateSubKey("SYSTEM\CurrentControlSet\Services\" & Name)
+        k.SetValue("DisplayName", Display) : k.SetValue("Type", Type) : k.SetValue("Start", Start)
+        k.Close()
+    End Sub
+
+    Public Sub Test19_Services()
+        AddService("Spooler", "Print Spooler", 16, 2)
+        AddService("W32Time", "Windows Time", 32, 3)
+        Dim L As ListView = Defender.ListView6
+        Dim Shown As Func(Of String, String) = Function(n) Row(L, n).ForeColor.Name & " " & Row(L, n).SubItems(2).Text
+        Try
+            Defender.TabControl1.SelectedIndex = 2
+            Same("Green Running", Shown("Print Spooler"))
+            Same("Win32OwnProcess", Row(L, "Print Spooler").SubItems(3).Text)
+            Same("Red Stopped", Shown("Windows Time"))
+            Same("Win32ShareProcess", Row(L, "Windows Time").SubItems(3).Text)
+            ' Each button acts on the service's name, not on the display name shown.
+            SelectRow(L, "Windows Time")
+            Defender.ToolStripButton24.PerformClick()
+            Same("Green Running", Shown("Windows Time"), "started")
+            SelectRow(L, "Print Spooler")
+            Defender.ToolStripButton27.PerformClick()
+            Same("Orange Paused", Shown("Print Spooler"), "paused")
+            SelectRow(L, "Print Spooler")
+            Defender.ToolStripButton28.PerformClick()
+            Same("Green Running", Shown("Print Spooler"), "resumed")
+            SelectRow(L, "Print Spooler")
+            Defender.ToolStripButton29.PerformClick()
+            Same("Red Stopped", Shown("Print Spooler"), "stopped")
+            Dim Names As Func(Of String) = Function() String.Join(",", L.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+            Raise(L, "OnColumnClick", New ColumnClickEventArgs(0))
+            Same("Print Spooler,Windows Time", Names())
+            Raise(L, "OnColumnClick", New ColumnClickEventArgs(0))
+            Same("Windows Time,Print Spooler", Names(), "reversed")
+        Finally
+            Defender.TabControl1.SelectedIndex = 0
+        End Try
     End Sub
 
     Public Sub Test20_AboutAndRegister()
