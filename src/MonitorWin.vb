@@ -29,7 +29,8 @@ Public Class MonitorWin
     Public Shadows Sub Show()
         ShownRegBlock = RegBlock
         If RegBlock = True Then
-            ' After RegLocationOnly: tmp1 root label, tmp3 subkey, tmp8 program, tmp9 value name.
+            ' After RegLocationOnly: tmp1 root label, tmp3 subkey, tmp8 program, tmp5 command;value
+            ' name.
             ShownRoot = CStr(tmp1)
             ShownKey = CStr(tmp3)
             ShownValue = ValueNameOf()
@@ -60,22 +61,17 @@ Public Class MonitorWin
     End Sub
 
     ''' <summary>
-    ''' The value name from the last RegLocationOnly. tmp9 is cut by the length of tmp8, which is
-    ''' "Unknown.exe" when the command is no .exe, so then the name is taken after the last ";"
-    ''' of tmp5 (command;value name).
+    ''' The value name from the last RegLocationOnly: the last field of tmp5 (command;value name).
+    ''' tmp9 is cut by the length of tmp8, which JustTheExe or "Unknown.exe" may have changed.
     ''' </summary>
     Private Function ValueNameOf() As String
-        Dim Name As String = CStr(tmp9)
-        If CStr(tmp8) = "Unknown.exe" And InStr(CStr(tmp5), ";") > 0 Then
-            Name = Mid(CStr(tmp5), InStrRev(CStr(tmp5), ";") + 1)
-        End If
-        Return Name
+        Return Mid(CStr(tmp5), InStrRev(CStr(tmp5), ";") + 1)
     End Function
 
     ''' <summary>
-    ''' Deletes the value from its key, or the shortcut file, then records both baselines again so
-    ''' the change is not reported, and hides the window. Messages are shown only when the user
-    ''' asked for the block from this window.
+    ''' Deletes the value from its key, or the shortcut file, and hides the window. The baselines
+    ''' stay as they are, so another new entry still waiting is asked about on the next check.
+    ''' Messages are shown only when the user asked for the block from this window.
     ''' </summary>
     Private Function RemoveEntry(ByVal IsReg As Boolean, ByVal RootLabel As String, ByVal KeyPath As String, ByVal ValueName As String, ByVal Shortcut As String, ByVal ShowErrors As Boolean) As Boolean
         Try
@@ -104,27 +100,21 @@ Public Class MonitorWin
         If RemoveEntry = False And ShowErrors = True Then
             MsgBox("The startup entry could not be removed.", MsgBoxStyle.Exclamation)
         End If
-        RecordBaselines()
         If Me.Visible = True Then Me.Hide()
     End Function
 
-    ''' <summary>
-    ''' Takes the startup locations as they are now as the new baselines, as starting the monitor
-    ''' does.
-    ''' </summary>
-    Private Sub RecordBaselines()
-        Try
-            Form1.ListView1.Items.Clear()
-            Form1.RecordReg(Form1.ListView1)
-            Form1.ListView3.Items.Clear()
-            Form1.RecordStartMenu(Form1.ListView3)
-        Catch ex As Exception
-        End Try
-    End Sub
-
     Private Sub Allow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Allow.Click
-        ' The entry stays, and the new baselines hold it so it is not reported again.
-        RecordBaselines()
+        ' The entry stays, and only it joins the baseline, from the last check's snapshot, so it
+        ' is not reported again while another new entry still waiting is.
+        If ShownRegBlock = True Then
+            For Each Item As ListViewItem In Form1.ListView2.Items
+                If Item.SubItems(3).Text = ShownRoot And Item.SubItems(2).Text = ShownKey And Item.Text = ShownValue Then Form1.ListView1.Items.Add(CType(Item.Clone(), ListViewItem))
+            Next
+        Else
+            For Each Item As ListViewItem In Form1.ListView4.Items
+                If Item.SubItems(3).Text = ShownShortcut Then Form1.ListView3.Items.Add(CType(Item.Clone(), ListViewItem))
+            Next
+        End If
         Me.Hide()
     End Sub
 

@@ -496,6 +496,25 @@ Public Module RuleTests
         Check(Win.Visible, "HKU alert")
         Win.Block.PerformClick()
         Check(Read(Registry.Users, HuRunKey, "BlockHu") Is Nothing, "HKU value blocked")
+        ' Two new entries in one check, without a drive letter: each is asked about in turn and
+        ' blocked by its value name.
+        SetRun(Registry.CurrentUser, "Env Path App", "%ProgramFiles%\EnvApp\envapp.exe /start")
+        SetRun(Registry.CurrentUser, "Rel App", """..\tools\mcs.exe"" /nologo")
+        For Each Round As Integer In {1, 2}
+            Scan()
+            Check(Win.Visible, "asked, round " & Round)
+            Win.Block.PerformClick()
+        Next
+        Check(GetRun(Registry.CurrentUser, "Env Path App") Is Nothing And GetRun(Registry.CurrentUser, "Rel App") Is Nothing, "both blocked")
+        ' Allow takes only its own entry into the baseline; the twin is asked about next.
+        SetRun(Registry.LocalMachine, "Twin One", "C:\p\twin1.exe")
+        SetRun(Registry.LocalMachine, "Twin Two", "C:\p\twin2.exe")
+        For Each Round As Integer In {1, 2}
+            Scan()
+            Check(Win.Visible, "twin asked, round " & Round)
+            Win.Allow.PerformClick()
+        Next
+        Check(GetRun(Registry.LocalMachine, "Twin One") IsNot Nothing And GetRun(Registry.LocalMachine, "Twin Two") IsNot Nothing, "both allowed")
         Check(Dialogs.Seen.Count = 0, "no message: " & String.Join("|", Dialogs.Seen))
         Scan()
         Check(Not Win.Visible, "blocked entries not reported again")
@@ -522,6 +541,12 @@ Public Module RuleTests
         Scan()
         Check(Not Win.Visible, "no window")
         Check(GetRun(Registry.LocalMachine, "Bad2") Is Nothing, "blocked without asking")
+        ' A command without a drive letter is removed by its value name too.
+        SetRun(Registry.CurrentUser, "Env Bad", "%ProgramFiles%\EnvBad\envbad.exe /start")
+        Scan()
+        Win.AlwaysBlock.PerformClick()
+        Check(GetRun(Registry.CurrentUser, "Env Bad") Is Nothing, "env value blocked")
+        Same("1", Read(Registry.LocalMachine, "SOFTWARE\Drasara\AutoBlock\envbad.exe", "Enabled"))
         Check(Dialogs.Seen.Count = 0, "no message")
     End Sub
 
