@@ -911,6 +911,8 @@ Registry:
         Const SW_SHOWMINNOACTIVE = 7
 
         Public Sub New(ByVal linkPath As String)
+            ' Where there is no COM (not Windows), the link is read through IWshRuntimeLibrary.
+            If Environment.OSVersion.Platform <> PlatformID.Win32NT Then m_sPath = linkPath : Exit Sub
             ' Get shell's IShellLink interface
             Dim clsidShellLink As New Guid("00021401-0000-0000-C000-000000000046")
             ' The shell link object is created by CLSID, and the same object is later cast to
@@ -970,6 +972,7 @@ Registry:
 
         Public Property Path() As String
             Get
+                If m_Link Is Nothing Then Return New IWshRuntimeLibrary.WshShell().CreateShortcut(m_sPath).TargetPath
                 Dim sb As New StringBuilder(MAX_PATH)
                 Dim wfd As WIN32_FIND_DATAA
                 m_Link.GetPath(sb, sb.Capacity, wfd, SLGP_FLAGS.SLGP_UNCPRIORITY)

@@ -10,8 +10,10 @@ Public Module FreshWindows
     End Sub
 
     Public Sub Apply()
-        ' The all-users Start Menu: an existing empty folder that holds Programs\Startup.
-        Dim StartMenu As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Start Menu")
+        ' The all-users Start Menu: an existing empty folder that holds Programs\Startup, in the
+        ' machine-wide temporary folder, not under the home: the program takes a path that holds
+        ' the user's name for the user's own Startup folder.
+        Dim StartMenu As String = IO.Path.Combine(IO.Path.GetTempPath(), "Start Menu")
         Dim ShellFolders As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders")
         If ShellFolders.GetValue("Common Start Menu") Is Nothing Then
             IO.Directory.CreateDirectory(IO.Path.Combine(StartMenu, "Programs", "Startup"))

@@ -31,6 +31,11 @@ Public Module JobTests
         Return p.ExitCode
     End Function
 
+    ' The all-users Startup folder that FreshWindows gives, joined as the program joins it.
+    Private Function AllUsersStartup() As String
+        Return CStr(Read(Registry.LocalMachine, "Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders", "Common Start Menu")) & "\Programs\Startup\"
+    End Function
+
     ' Puts rows in the Services list (no services here) and returns it.
     Private Function FillServices(ByVal ParamArray Rows As String()()) As ListView
         Dim L As ListView = Defender.ListView6
@@ -530,5 +535,35 @@ Public Module JobTests
 
     Public Sub Test21_EndSession()
         Same(0, RunChild("endsession"), "WM_QUERYENDSESSION ends the program")
+    End Sub
+
+    Public Sub Test22_Shortcut()
+        ' Create writes an all-users shortcut; the list reads it back with its target.
+        Dim Lnk As String = AllUsersStartup() & "Clock.lnk"
+        Dim Exe As String = IO.Path.Combine(Application.StartupPath, "StartupDefender.exe")
+        ' Test08 closes an edit by the dialog's X, which leaves Create in edit mode.
+        Defender.EditIt = False
+        Try
+            Defender.ToolStripButton14.PerformClick()
+            Dim C As Create = Global.Startup_Defender.My.MyProject.Forms.Create
+            C.StartPlace.Text = "Start menu: ALL USERS"
+            C.TextBox4.Text = Exe : C.TextBox6.Text = "Clock"
+            C.Button4.PerformClick()
+            Same(3, GroupOf(Defender.startList, "Clock.lnk"))
+            Same(Exe, Row(Defender.startList, "Clock.lnk").SubItems(1).Text)
+        Finally
+            IO.File.Delete(Lnk)
+        End Try
+    End Sub
+
+    Public Sub Test23_StartWithShortcut()
+        Dim Lnk As Object = New IWshRuntimeLibrary.WshShell().CreateShortcut(AllUsersStartup() & "Clock.lnk")
+        Lnk.TargetPath = ProgramExe()
+        Lnk.Save()
+        Try
+            Same(0, RunChild("exit"), "started with a shortcut in the startup folder")
+        Finally
+            IO.File.Delete(Lnk.FullName)
+        End Try
     End Sub
 End Module
