@@ -102,9 +102,10 @@ Partial Public Class Form1
                     End If
                 Else
                     If startList.Items(e.Index).Checked = False Then
-                        ' A ":\" in column 3 marks a file in a startup folder. Any other entry is
-                        ' a registry value and is handled by ReEnable or Disable.
-                        If InStr(startList.Items(e.Index).SubItems(3).Text, ":\") Then
+                        ' A full file path in column 3 (a drive, or "/" off Windows) marks a file in
+                        ' a startup folder. Any other entry is a registry value and is handled by
+                        ' ReEnable or Disable.
+                        If IO.Path.IsPathRooted(startList.Items(e.Index).SubItems(3).Text) Then
                             ' A path that contains the user name is taken as the per-user Startup
                             ' folder. Any other path is taken as the all-users folder under Common
                             ' Start Menu.
@@ -134,7 +135,7 @@ Partial Public Class Form1
                             ReEnable(startList, e.Index)
                         End If
                     Else
-                        If InStr(startList.Items(e.Index).SubItems(3).Text, ":\") Then
+                        If IO.Path.IsPathRooted(startList.Items(e.Index).SubItems(3).Text) Then
                             If InStr(startList.Items(e.Index).SubItems(3).Text, username) Then
                                 If System.IO.File.Exists(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Startup) & "\Disabled\" & startList.Items(e.Index).Text) Then
                                     My.Computer.FileSystem.DeleteFile(startList.Items(e.Index).SubItems(3).Text)
@@ -367,7 +368,7 @@ Partial Public Class Form1
                 ListView1.Items.Clear()
                 RecordReg(ListView1)
         Else
-            If InStr(wlist.Items(SelIndex).SubItems(3).Text, ":\") Then
+            If IO.Path.IsPathRooted(wlist.Items(SelIndex).SubItems(3).Text) Then
                 If System.IO.File.Exists(wlist.Items(SelIndex).SubItems(3).Text) Then
                     My.Computer.FileSystem.DeleteFile(wlist.Items(SelIndex).SubItems(3).Text)
                 Else

@@ -159,9 +159,9 @@ Partial Public Class Form1
                 Case Else
 
                     If ListView5.Items(e.Index).Checked = False Then
-                        ' A ":\" in column 3 marks a startup-folder file; anything else is a
-                        ' registry entry handled by ReEnable or Disable.
-                        If InStr(ListView5.Items(e.Index).SubItems(3).Text, ":\") Then
+                        ' A full file path in column 3 marks a startup-folder file; anything else is
+                        ' a registry entry handled by ReEnable or Disable.
+                        If IO.Path.IsPathRooted(ListView5.Items(e.Index).SubItems(3).Text) Then
                             ' A path containing the current user name is taken as the per-user
                             ' Startup folder; every other path goes to the common Start
                             ' Menu\Programs\Startup.
@@ -197,7 +197,7 @@ Partial Public Class Form1
 
                         End If
                     Else
-                        If InStr(ListView5.Items(e.Index).SubItems(3).Text, ":\") Then
+                        If IO.Path.IsPathRooted(ListView5.Items(e.Index).SubItems(3).Text) Then
                             If InStr(ListView5.Items(e.Index).SubItems(3).Text, UserName) Then
                                 ' Disabling moves the file into a Disabled subfolder of the same
                                 ' Startup folder; if that name is already taken there, the source
@@ -327,7 +327,7 @@ Partial Public Class Form1
                 If Loading = False Then
                     ' Shows the column 3 path of every checked row before it is processed.
                     MsgBox(startList.Items.Item(item.Index).SubItems(3).Text)
-                    If InStr(startList.Items.Item(item.Index).SubItems(3).Text, ":\") Then
+                    If IO.Path.IsPathRooted(startList.Items.Item(item.Index).SubItems(3).Text) Then
                         If InStr(startList.Items.Item(item.Index).SubItems(3).Text, UserName) Then
                             If File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.Startup) & "\" & startList.Items.Item(item.Index).Text) Then
                                 My.Computer.FileSystem.DeleteFile(startList.Items.Item(item.Index).SubItems(3).Text)

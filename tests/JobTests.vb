@@ -31,6 +31,19 @@ Public Module JobTests
         Return p.ExitCode
     End Function
 
+    ' The all-users Startup folder that FreshWindows gives, joined as the program joins it.
+    Private Function AllUsersStartup() As String
+        Return CStr(Read(Registry.LocalMachine, "Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders", "Common Start Menu")) & "\Programs\Startup\"
+    End Function
+
+    ' A shortcut to the program's own exe in the all-users Startup folder; returns its path.
+    Private Function Shortcut(ByVal Name As String) As String
+        Dim Lnk As Object = New IWshRuntimeLibrary.WshShell().CreateShortcut(AllUsersStartup() & Name)
+        Lnk.TargetPath = ProgramExe()
+        Lnk.Save()
+        Return Lnk.FullName
+    End Function
+
     ' Puts rows of its own in the Services list and returns it.
     Private Function FillServices(ByVal ParamArray Rows As String()()) As ListView
         Dim L As ListView = Defender.ListView6
@@ -165,6 +178,18 @@ Public Module JobTests
         Tick(Defender.startList, "other.exe", True)
         Same("explorer.exe other.exe", Read(Registry.LocalMachine, WinlogonKey, "Shell"))
         Check(Read(Registry.CurrentUser, "Software\Startup Defender\WinLog", "other.exe") Is Nothing, "shell record gone")
+        ' A startup-folder shortcut moves into Disabled and back.
+        Dim Lnk As String = Shortcut("Tool.lnk")
+        Try
+            Defender.RefreshAll()
+            Tick(Defender.startList, "Tool.lnk", False)
+            Check(IO.File.Exists(AllUsersStartup() & "Disabled\Tool.lnk") And Not IO.File.Exists(Lnk), "moved into Disabled")
+            Tick(Defender.startList, "Tool.lnk", True)
+            Check(IO.File.Exists(Lnk) And Not IO.File.Exists(AllUsersStartup() & "Disabled\Tool.lnk"), "moved back")
+        Finally
+            IO.File.Delete(Lnk)
+            IO.File.Delete(AllUsersStartup() & "Disabled\Tool.lnk")
+        End Try
         ' An Auto Block filter.
         Tick(Defender.startList, "evil.exe", False)
         Same("0", Read(Registry.LocalMachine, "SOFTWARE\Drasara\AutoBlock\evil.exe", "Enabled"))
@@ -181,6 +206,13 @@ Public Module JobTests
         Defender.ToolStripButton13.PerformClick()
         Check(GetRun(Registry.CurrentUser, "CuApp") Is Nothing, "value deleted")
         Check(Row(Defender.startList, "CuApp") Is Nothing, "row gone")
+        ' A startup-folder shortcut: its file goes.
+        Dim Lnk As String = Shortcut("Tool.lnk")
+        Defender.RefreshAll()
+        SelectRow(Defender.startList, "Tool.lnk")
+        Defender.ToolStripButton13.PerformClick()
+        Check(Not IO.File.Exists(Lnk), "shortcut deleted")
+        IO.File.Delete(Lnk)
     End Sub
 
     Public Sub Test06_RunNow()
@@ -591,5 +623,33 @@ Public Module JobTests
 
     Public Sub Test21_EndSession()
         Same(0, RunChild("endsession"), "WM_QUERYENDSESSION ends the program")
+    End Sub
+
+    Public Sub Test22_Shortcut()
+        ' Create writes an all-users shortcut; the list reads it back with its target.
+        Dim Lnk As String = AllUsersStartup() & "Clock.lnk"
+        Dim Exe As String = IO.Path.Combine(Application.StartupPath, "StartupDefender.exe")
+        ' Test08 closes an edit by the dialog's X, which leaves Create in edit mode.
+        Defender.EditIt = False
+        Try
+            Defender.ToolStripButton14.PerformClick()
+            Dim C As Create = Global.Startup_Defender.My.MyProject.Forms.Create
+            C.StartPlace.Text = "Start menu: ALL USERS"
+            C.TextBox4.Text = Exe : C.TextBox6.Text = "Clock"
+            C.Button4.PerformClick()
+            Same(3, GroupOf(Defender.startList, "Clock.lnk"))
+            Same(Exe, Row(Defender.startList, "Clock.lnk").SubItems(1).Text)
+        Finally
+            IO.File.Delete(Lnk)
+        End Try
+    End Sub
+
+    Public Sub Test23_StartWithShortcut()
+        Dim Lnk As String = Shortcut("Clock.lnk")
+        Try
+            Same(0, RunChild("exit"), "started with a shortcut in the startup folder")
+        Finally
+            IO.File.Delete(Lnk)
+        End Try
     End Sub
 End Module

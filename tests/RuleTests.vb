@@ -140,12 +140,12 @@ Public Module RuleTests
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce")
         Delete("OnceDel")
         Check(SeenText("unable to remove registry entry"), "missing key reported")
-        ' A startup-folder row (":\" in column 3) whose file is gone. Such rows cannot be listed
-        ' on this host (no .lnk), so one is added as GetStartup adds it.
+        ' A startup-folder row (a full file path in column 3) whose file is gone, added as
+        ' GetStartup adds it.
         Dim Lnk As ListViewItem = Defender.startList.Items.Add("gone.lnk")
         Lnk.SubItems.Add("C:\p\gone.exe")
         Lnk.SubItems.Add("CurrentUser")
-        Lnk.SubItems.Add("C:\Startup\gone.lnk")
+        Lnk.SubItems.Add(Path.GetTempPath() & "Startup\gone.lnk")
         Lnk.Group = Defender.startList.Groups(3)
         Delete("gone.lnk")
         Check(SeenText("File could not be removed"), "missing file reported")
