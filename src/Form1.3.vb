@@ -519,13 +519,19 @@ Partial Public Class Form1
     End Sub
 
     Sub GoogleIt(ByVal GWhat As String)
-        ' Off Windows the URL goes to the desktop's opener, xdg-open, as its one argument.
-        If Environment.OSVersion.Platform = PlatformID.Unix Then
-            Process.Start("xdg-open", """http://www.google.com.au/search?q=" & GWhat & """")
-            Exit Sub
-        End If
+        If OpenedOnDesktop("http://www.google.com.au/search?q=" & GWhat) Then Exit Sub
         System.Diagnostics.Process.Start("http://www.google.com.au/search?q=" & GWhat)
     End Sub
+
+    ''' <summary>
+    ''' Off Windows a URL or folder goes to the desktop's opener, xdg-open, as its one argument,
+    ''' and True is returned. On Windows nothing is done.
+    ''' </summary>
+    Function OpenedOnDesktop(ByVal Target As String) As Boolean
+        If Environment.OSVersion.Platform <> PlatformID.Unix Then Return False
+        Process.Start("xdg-open", """" & Target & """")
+        Return True
+    End Function
 
     Private Sub ToolStripButton7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         NewEntry = True

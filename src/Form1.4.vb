@@ -581,10 +581,7 @@ TimerRestart:
 
     Private Sub ExploreProgramLocationToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExploreProgramLocationToolStripMenuItem.Click
         ' Off Windows the desktop's file manager, through xdg-open, stands in for Explorer.
-        If Environment.OSVersion.Platform = PlatformID.Unix Then
-            Process.Start("xdg-open", """" & IO.Path.GetDirectoryName(FileDirectory) & """")
-            Exit Sub
-        End If
+        If OpenedOnDesktop(IO.Path.GetDirectoryName(FileDirectory)) Then Exit Sub
         ' The path is wrapped in quotes so a path with spaces reaches /select as one argument.
         Shell("Explorer /N,/select,""" & FileDirectory & """", AppWinStyle.MaximizedFocus)
     End Sub

@@ -96,17 +96,11 @@ Partial Public Class Form1
         AboutBox1.Show()
     End Sub
     Private Sub ToolStripMenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem5.Click
-        If Environment.OSVersion.Platform = PlatformID.Unix Then
-            Process.Start("xdg-open", """http://www.vendor-site.example""")
-            Exit Sub
-        End If
+        If OpenedOnDesktop("http://www.vendor-site.example") Then Exit Sub
         Process.Start("http://www.vendor-site.example")
     End Sub
     Private Sub ToolStripMenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem6.Click
-        If Environment.OSVersion.Platform = PlatformID.Unix Then
-            Process.Start("xdg-open", """http://www.vendor-site.example/forum/index.asp""")
-            Exit Sub
-        End If
+        If OpenedOnDesktop("http://www.vendor-site.example/forum/index.asp") Then Exit Sub
         Process.Start("http://www.vendor-site.example/forum/index.asp")
     End Sub
     Private Sub ToolStripMenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem7.Click
