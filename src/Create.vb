@@ -55,6 +55,10 @@ Public Class Create
             Button4.Text = "Create Startup"
         End If
     End Sub
+    ' However the dialog is closed, it opens next in create mode, as its Close button leaves it.
+    Private Sub Create_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        Form1.EditIt = False
+    End Sub
     Private Sub TextBox5_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
         If TextBox5.Text = "" Then Exit Sub
         If Microsoft.VisualBasic.Right(TextBox5.Text, 1) <> "\" Then

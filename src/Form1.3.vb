@@ -197,11 +197,11 @@ Partial Public Class Form1
         MouseClicked = True
         ' Column 0 of the selected row becomes the search term for the Google button. A blank name
         ' only shows a prompt.
-        If Trim(startList.Items(SelIndex).SubItems(0).Text) = "" Then
-            MsgBox("Select an item in the list below before pressing the Google button", MsgBoxStyle.Information)
-            Exit Sub
-        End If
         Try
+            If Trim(startList.Items(SelIndex).SubItems(0).Text) = "" Then
+                MsgBox("Select an item in the list below before pressing the Google button", MsgBoxStyle.Information)
+                Exit Sub
+            End If
             GoogleItem = startList.Items(SelIndex).SubItems(0).Text
         Catch ex As Exception
         End Try

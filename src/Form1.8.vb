@@ -254,18 +254,18 @@ Partial Public Class Form1
         ' SelIndex comes from the last selection in ListView5, and GoogleItem is read from
         ' ListView5 at that index; an out-of-range index is swallowed and GoogleItem keeps its old
         ' value.
-        If Trim(ListView5.Items(SelIndex).SubItems(0).Text) = "" Then
-            MsgBox("Select an item in the list below before pressing the Google button", vbInformation)
-            Exit Sub
-        Else
+        Try
+            If Trim(ListView5.Items(SelIndex).SubItems(0).Text) = "" Then
+                MsgBox("Select an item in the list below before pressing the Google button", vbInformation)
+                Exit Sub
+            Else
 
 
-            Try
                 GoogleItem = ListView5.Items.Item(SelIndex).SubItems(0).Text
 
-            Catch ex As Exception
-            End Try
-        End If
+            End If
+        Catch ex As Exception
+        End Try
     End Sub
 
 

@@ -24,6 +24,18 @@ Public Module FreshWindows
         If Winlogon.GetValue("Shell") Is Nothing Then Winlogon.SetValue("Shell", "explorer.exe")
         Winlogon.Close()
         Registry.Users.CreateSubKey(".DEFAULT\Software\Microsoft\Windows\CurrentVersion\Run").Close()
+        ' Two services of every fresh Windows, as Windows keeps them, where there is none yet.
+        Dim Services As RegistryKey = Registry.LocalMachine.CreateSubKey("SYSTEM\CurrentControlSet\Services")
+        If Services.SubKeyCount = 0 Then
+            For Each Service As String() In New String()() {New String() {"Spooler", "Print Spooler", "16", "2"}, New String() {"W32Time", "Windows Time", "32", "3"}}
+                Dim Key As RegistryKey = Services.CreateSubKey(Service(0))
+                Key.SetValue("DisplayName", Service(1))
+                Key.SetValue("Type", CInt(Service(2)), RegistryValueKind.DWord)
+                Key.SetValue("Start", CInt(Service(3)), RegistryValueKind.DWord)
+                Key.Close()
+            Next
+        End If
+        Services.Close()
     End Sub
 
 End Module

@@ -297,6 +297,15 @@ Public Module JobTests
         Dialogs.Answer(New Action(Of Form)(Sub(f) Shown = CStr(CType(f, Create).StartPlace.SelectedItem)))
         Defender.ToolStripButton30.PerformClick()
         Same("Start menu: CURRENT USER", Shown)
+        ' That edit was closed by the dialog's X: New Entry creates, and the selected row stays.
+        SelectRow(Defender.startList, "EdApp2")
+        Defender.ToolStripButton14.PerformClick()
+        Dim NewEntry As Create = Global.Startup_Defender.My.MyProject.Forms.Create
+        NewEntry.StartPlace.Text = "Registry: HKEY_CURRENT_USER\Run\"
+        NewEntry.TextBox4.Text = "C:\Fresh\fresh.exe" : NewEntry.TextBox6.Text = "Fresh"
+        Same("Create Startup", NewEntry.Button4.Text)
+        NewEntry.Button4.PerformClick()
+        Check(GetRun(Registry.CurrentUser, "Fresh") IsNot Nothing And GetRun(Registry.CurrentUser, "EdApp2") IsNot Nothing, "created, selected row kept")
     End Sub
 
     Public Sub Test09_Search()
@@ -319,6 +328,10 @@ Public Module JobTests
         Defender.ToolStripButton13.PerformClick()
         Check(GetRun(Registry.CurrentUser, "FindB") Is Nothing And GetRun(Registry.CurrentUser, "Other") IsNot Nothing, "deleted in results")
         Check(Row(Defender.ListView5, "FindB") Is Nothing And Row(Defender.ListView5, "FindA") IsNot Nothing, "search run again")
+        ' A click on a blank part of either list, with SelIndex past its end, leaves the window.
+        Defender.SelIndex = Defender.startList.Items.Count
+        Raise(Defender.ListView5, "OnMouseUp", Mouse())
+        Raise(Defender.startList, "OnMouseUp", Mouse())
         Raise(Defender.PictureBox3, "OnClick", EventArgs.Empty)
         Check(Defender.TextBox10.Text = "" And Row(Defender.startList, "Other") IsNot Nothing, "search cleared")
         Check(Dialogs.Seen.Count = 0, "no error message: " & String.Join("; ", Dialogs.Seen))
@@ -553,15 +566,8 @@ Public Module JobTests
     End Sub
 
     ' A service of the test's own, as Windows keeps it.
-    Private Sub AddService(ByVal Name As String, ByVal Display As String, ByVal Type As Integer, ByVal Start As Integer)
-        Dim k As RegistryKey = Registry.LocalMachine.CreateSubKey("SYSTEM\CurrentControlSet\Services\" & Name)
-        k.SetValue("DisplayName", Display) : k.SetValue("Type", Type) : k.SetValue("Start", Start)
-        k.Close()
-    End Sub
-
     Public Sub Test19_Services()
-        AddService("Spooler", "Print Spooler", 16, 2)
-        AddService("W32Time", "Windows Time", 32, 3)
+        ' The two services that a fresh Windows has.
         Dim L As ListView = Defender.ListView6
         Dim Shown As Func(Of String, String) = Function(n) Row(L, n).ForeColor.Name & " " & Row(L, n).SubItems(2).Text
         Try
@@ -629,8 +635,6 @@ Public Module JobTests
         ' Create writes an all-users shortcut; the list reads it back with its target.
         Dim Lnk As String = AllUsersStartup() & "Clock.lnk"
         Dim Exe As String = IO.Path.Combine(Application.StartupPath, "StartupDefender.exe")
-        ' Test08 closes an edit by the dialog's X, which leaves Create in edit mode.
-        Defender.EditIt = False
         Try
             Defender.ToolStripButton14.PerformClick()
             Dim C As Create = Global.Startup_Defender.My.MyProject.Forms.Create
