@@ -27,15 +27,19 @@ Public Module FreshWindows
         ' Two services of every fresh Windows, as Windows keeps them, where there is none yet.
         Dim Services As RegistryKey = Registry.LocalMachine.CreateSubKey("SYSTEM\CurrentControlSet\Services")
         If Services.SubKeyCount = 0 Then
-            For Each Service As String() In New String()() {New String() {"Spooler", "Print Spooler", "16", "2"}, New String() {"W32Time", "Windows Time", "32", "3"}}
-                Dim Key As RegistryKey = Services.CreateSubKey(Service(0))
-                Key.SetValue("DisplayName", Service(1))
-                Key.SetValue("Type", CInt(Service(2)), RegistryValueKind.DWord)
-                Key.SetValue("Start", CInt(Service(3)), RegistryValueKind.DWord)
-                Key.Close()
-            Next
+            AddService(Services, "Spooler", "Print Spooler", 16, 2)
+            AddService(Services, "W32Time", "Windows Time", 32, 3)
         End If
         Services.Close()
+    End Sub
+
+    ' A service key as Windows keeps it: its display name, and its type and start mode as DWORDs.
+    Private Sub AddService(ByVal Services As RegistryKey, ByVal Name As String, ByVal Display As String, ByVal Type As Integer, ByVal Start As Integer)
+        Dim Key As RegistryKey = Services.CreateSubKey(Name)
+        Key.SetValue("DisplayName", Display)
+        Key.SetValue("Type", Type, RegistryValueKind.DWord)
+        Key.SetValue("Start", Start, RegistryValueKind.DWord)
+        Key.Close()
     End Sub
 
 End Module
