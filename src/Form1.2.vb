@@ -185,6 +185,8 @@ Partial Public Class Form1
         Next
 
         '****** CurrentUserStartup\Disabled Folder lnks***********
+        ' Emptied first, as FindFiles leaves the names of the Startup folder in place.
+        ReDim Lnks(100)
         FindFiles("*", Environment.GetFolderPath(Environment.SpecialFolder.Startup) & "\Disabled\", Lnks)
         For i As Integer = 0 To Lnks.Length - 1
             If Lnks(i) = "" Then Exit For

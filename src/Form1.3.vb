@@ -88,13 +88,13 @@ Partial Public Class Form1
                             End If
                             Dim NewVal As String = ""
                             Dim h As Integer
-                            ' The Shell value is rebuilt without any token that contains the entry
-                            ' name. Each kept token is prepended, which reverses their order: "a b
-                            ' c" with b removed becomes "c a".
+                            ' The Shell value is rebuilt without the entry's command. Each kept
+                            ' token is appended, so the order stays: "a b c" with b removed
+                            ' becomes "a c".
                             For h = 0 To Arry.GetUpperBound(0)
-                                If InStr(Arry(h), startList.Items(e.Index).Text) Then
+                                If Arry(h) = startList.Items(e.Index).SubItems(1).Text Then
                                 Else
-                                    NewVal = Arry(h) & " " & NewVal
+                                    NewVal = NewVal & " " & Arry(h)
                                 End If
                             Next h
                             My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows NT\CurrentVersion\Winlogon", "Shell", Trim(NewVal))
@@ -341,12 +341,12 @@ Partial Public Class Form1
                     Dim Arry As Object()
                     Arry = ShellValue.Split(" ")
                     Dim h As Object
-                    ' Same filter as when disabling: every token that contains the entry name is
-                    ' dropped, and the kept tokens come out in reverse order.
+                    ' Same filter as when disabling: the entry's command is dropped, and the
+                    ' kept tokens stay in their order.
                     For h = 0 To Arry.GetUpperBound(0)
-                        If InStr(Arry(h), wlist.Items(SelIndex).Text) Then
+                        If Arry(h) = wlist.Items(SelIndex).SubItems(1).Text Then
                         Else
-                            OrigValue = Arry(h) & " " & OrigValue
+                            OrigValue = OrigValue & " " & Arry(h)
                         End If
                     Next h
                     My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows NT\CurrentVersion\Winlogon", "Shell", Trim(OrigValue))
@@ -377,6 +377,9 @@ Partial Public Class Form1
             Else
                 Dim WholeReg As String
                 WholeReg = wlist.Items(SelIndex).SubItems(3).Text
+                ' A value that is already gone, or a key this account may not write, is reported
+                ' and the list is read again.
+                Try
                 ' Unticked registry entries are always opened under HKCU using the subkey in
                 ' column 2, whatever hive column 3 names.
                 If wlist.Items(SelIndex).Checked = False Then
@@ -429,6 +432,9 @@ Partial Public Class Form1
                         End If
                     End If
                 End If
+                Catch myerror As Exception
+                    MsgBox("Error, unable to remove registry entry.", MsgBoxStyle.Exclamation)
+                End Try
             End If
             RefreshAll()
             ListView1.Items.Clear()

@@ -111,13 +111,18 @@ Partial Public Class Form1
 
                     MonitorWin.FileGoogle = FileOnly(tmp8)
 
-                    icon1 = System.Drawing.Icon.ExtractAssociatedIcon(tmp8)
-                    ' The list is cleared first so the icon just added is at index 0, which is the
-                    ' index ProgIcon reads next.
-                    imlLargeListView.Images.Clear()
-                    imlLargeListView.Images.Add(tmp8, icon1)
-                    MonitorWin.ProgIcon.Image = imlLargeListView.Images.Item(0)
-                    MonitorWin.ProgIcon.Visible = True
+                    Try
+                        ' ExtractAssociatedIcon throws when the target is empty or missing. The
+                        ' block goes ahead without a new icon.
+                        icon1 = System.Drawing.Icon.ExtractAssociatedIcon(tmp8)
+                        ' The list is cleared first so the icon just added is at index 0, which is
+                        ' the index ProgIcon reads next.
+                        imlLargeListView.Images.Clear()
+                        imlLargeListView.Images.Add(tmp8, icon1)
+                        MonitorWin.ProgIcon.Image = imlLargeListView.Images.Item(0)
+                        MonitorWin.ProgIcon.Visible = True
+                    Catch ex As Exception
+                    End Try
                     MonitorWin.BlockIt()
                     ' Leaves both loops after the first entry matched in ListBox1, so further new
                     ' entries are not handled on this tick.
@@ -131,11 +136,14 @@ Partial Public Class Form1
 
             MonitorWin.FileGoogle = FileOnly(tmp8)
 
-            icon1 = System.Drawing.Icon.ExtractAssociatedIcon(tmp8)
-            imlLargeListView.Images.Clear()
-            imlLargeListView.Images.Add(tmp8, icon1)
-            MonitorWin.ProgIcon.Image = imlLargeListView.Images.Item(0)
-            MonitorWin.ProgIcon.Visible = True
+            Try
+                icon1 = System.Drawing.Icon.ExtractAssociatedIcon(tmp8)
+                imlLargeListView.Images.Clear()
+                imlLargeListView.Images.Add(tmp8, icon1)
+                MonitorWin.ProgIcon.Image = imlLargeListView.Images.Item(0)
+                MonitorWin.ProgIcon.Visible = True
+            Catch ex As Exception
+            End Try
             MonitorWin.Show()
         Next
         '====================================
@@ -200,7 +208,7 @@ TimerRestart:
         'If requested then Load the Local Machine Run Lists
         'The following allows anyone but admin to change so have unmouted the code for testing
         ModReg.GetRootKeyAndPath("My Computer\HKEY_USERS\.DEFAULT\Software\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
-        key = RootKey.OpenSubKey(strPath, True)
+        key = RootKey.OpenSubKey(strPath)
         If Not key Is Nothing Then
             theSubValueNames = CType(key.GetValueNames(), String())
             key.Close()
@@ -215,12 +223,12 @@ TimerRestart:
                 ' RecordReg and UpdateRegList.
                 objLI.SubItems.Add("HKEY_USER\")
             Next
-
+        End If
 
             '++++++++++++++HKEY_LOCAL_MACHINE RUN
             'Run HKEY_LOCAL_MACHINE
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
-            key = RootKey.OpenSubKey(strPath, True)
+            key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
                 theSubValueNames = CType(key.GetValueNames(), String())
                 key.Close()
@@ -236,7 +244,7 @@ TimerRestart:
             End If
             'RunOnce Check
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce\", RootKey, strPath)
-            key = RootKey.OpenSubKey(strPath, True)
+            key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
                 theSubValueNames = CType(key.GetValueNames(), String())
                 key.Close()
@@ -254,7 +262,7 @@ TimerRestart:
             '++++++++++++++HKEY_LOCAL_MACHINE RUNOnceEX
             'Run HKEY_LOCAL_MACHINE
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnceEx\", RootKey, strPath)
-            key = RootKey.OpenSubKey(strPath, True)
+            key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
                 theSubValueNames = CType(key.GetValueNames(), String())
                 key.Close()
@@ -272,7 +280,7 @@ TimerRestart:
             '++++++++++++++HKEY_LOCAL_MACHINE RUNSERVICES()
             'Run HKEY_LOCAL_MACHINE
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\RunServices\", RootKey, strPath)
-            key = RootKey.OpenSubKey(strPath, True)
+            key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
                 theSubValueNames = CType(key.GetValueNames(), String())
                 key.Close()
@@ -293,7 +301,7 @@ TimerRestart:
             'This is a little un tidy
             '++++++++++++++HKEY_LOCAL_MACHINE RUNServices_X64
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
-            key = RootKey.OpenSubKey(strPath, True)
+            key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
                 theSubValueNames = CType(key.GetValueNames(), String())
                 key.Close()
@@ -309,7 +317,7 @@ TimerRestart:
             End If
             'X64 RunOnce Check
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\RunOnce\", RootKey, strPath)
-            key = RootKey.OpenSubKey(strPath, True)
+            key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
                 theSubValueNames = CType(key.GetValueNames(), String())
                 key.Close()
@@ -325,7 +333,6 @@ TimerRestart:
             End If
             '++++++++++++++++++++
 
-        End If
     End Sub
     Public Sub RegCheck()
         ListView2.Items.Clear()
@@ -491,7 +498,7 @@ TimerRestart:
         'If requested then Load the Local Machine Run Lists
         'The following allows anyone but admin to change so have unmouted the code for testing
         ModReg.GetRootKeyAndPath("My Computer\HKEY_USERS\.DEFAULT\Software\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
-        key = RootKey.OpenSubKey(strPath, True)
+        key = RootKey.OpenSubKey(strPath)
         If Not key Is Nothing Then
             theSubValueNames = CType(key.GetValueNames(), String())
             key.Close()

@@ -335,6 +335,7 @@ Partial Public Class Form1
             FileClose(intFileNumber)
 
         Catch ex As Exception
+            startList.EndUpdate()
             MessageBox.Show("Error loading file", "File Error", MessageBoxButtons.OK)
 
         Finally

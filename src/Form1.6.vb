@@ -81,6 +81,8 @@ Partial Public Class Form1
             End If
         Catch ex As Exception
             MsgBox("Can not edit the entry.", MsgBoxStyle.Exclamation)
+            EditIt = False
+            Exit Sub
         End Try
 
         ' When no location matches, the dialog still opens in edit mode with StartPlace left as it
@@ -117,10 +119,15 @@ Partial Public Class Form1
         RefreshAll()
     End Sub
     Private Sub ToolStripButton12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton12.Click
+        If ListView5.Focused Then
+            wlist = ListView5
+        Else
+            wlist = startList
+        End If
         Try
-            If Trim(startList.Items(SelIndex).Text) = "" Then : Exit Sub : End If
+            If Trim(wlist.Items(SelIndex).Text) = "" Then : Exit Sub : End If
             ' Runs the command line from SubItems(1). NormalNoFocus keeps focus on this window.
-            Shell(startList.Items(SelIndex).SubItems(1).Text, AppWinStyle.NormalNoFocus)
+            Shell(wlist.Items(SelIndex).SubItems(1).Text, AppWinStyle.NormalNoFocus)
         Catch ex As Exception
             MsgBox("Program could not start", MsgBoxStyle.Exclamation)
         End Try
@@ -262,12 +269,15 @@ Partial Public Class Form1
         End If
     End Sub
     Private Sub ListView6_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListView6.MouseUp
-        If Trim(ListView6.Items(ServSelIndex).SubItems(0).Text) = "" Then
-            MsgBox("Select an item in the list below before pressing the Google button", MsgBoxStyle.Information)
-            Exit Sub
-        End If
-        ' Stored for the Google button, which searches for whatever was last picked in any list.
-        GoogleItem = ListView6.Items(ServSelIndex).SubItems(0).Text
+        Try
+            If Trim(ListView6.Items(ServSelIndex).SubItems(0).Text) = "" Then
+                MsgBox("Select an item in the list below before pressing the Google button", MsgBoxStyle.Information)
+                Exit Sub
+            End If
+            ' Stored for the Google button, which searches for whatever was last picked in any list.
+            GoogleItem = ListView6.Items(ServSelIndex).SubItems(0).Text
+        Catch ex As Exception
+        End Try
     End Sub
     Private Sub ListView6_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView6.SelectedIndexChanged
         ' A deselect raises this event with no selected indices. ServSelIndex then keeps the last

@@ -139,13 +139,12 @@ Partial Public Class Form1
 
                                 For GetTasks = 0 To CheckTasks.GetUpperBound(0)
 
-                                    ' Tokens are matched against the item's first column, not the
-                                    ' command in column 1, and any token containing that text is
-                                    ' dropped. Prepending reverses the order: "a b c" with b
-                                    ' removed becomes "c a " and then "c a" after Trim.
-                                    If InStr(CheckTasks(GetTasks), ListView5.Items(e.Index).Text) Then
+                                    ' The token that is the command in column 1 is dropped.
+                                    ' Appending keeps the order: "a b c" with b removed becomes
+                                    ' " a c" and then "a c" after Trim.
+                                    If CheckTasks(GetTasks) = ListView5.Items(e.Index).SubItems(1).Text Then
                                     Else
-                                        NewEntry = CheckTasks(GetTasks) & " " & NewEntry
+                                        NewEntry = NewEntry & " " & CheckTasks(GetTasks)
                                     End If
 
                                 Next

@@ -1,5 +1,5 @@
 Module ModGen
-    Private Declare Function GetShortPathName Lib "kernel32" Alias "GetShortPathNameA" (ByVal lpszLongPath As String, ByVal lpszShortPath As String, ByVal cchBuffer As Long) As Integer
+    Private Declare Function GetShortPathName Lib "kernel32" Alias "GetShortPathNameA" (ByVal lpszLongPath As String, ByVal lpszShortPath As String, ByVal cchBuffer As Integer) As Integer
     Private Declare Function PathFileExists Lib "shlwapi.dll" Alias "PathFileExistsA" (ByVal pszPath As String) As Integer
     Private Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" _
     (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, _
@@ -129,9 +129,9 @@ Module ModGen
         Catch ex As Exception
             tmp8 = "Unknown.exe"
         End Try
-        ' The offset comes from the length of tmp8, not from the third ';'. For
-        ' "A;B;C:\p\x.exe;D", tmp5 is "C:\p\x.exe;D", tmp8 is "C:\p\x.exe" and tmp9 is "D".
-        tmp9 = tmp5.remove(0, Len(tmp8) + 1)
+        ' Everything after the third ';'. For "A;B;C:\p\x.exe /s;D", tmp5 is "C:\p\x.exe /s;D",
+        ' tmp8 is "C:\p\x.exe" and tmp9 is "D".
+        tmp9 = tmp5.remove(0, tmp7)
         tmp6 = FileOnly(tmp8)
 
     End Sub
@@ -314,7 +314,7 @@ Module ModGen
             Dim file As Object = Len(FilePath) ' Find the length
             Dim ext As Object = Len(FilePath) - InStr(LCase(FilePath), ".exe")
             Dim path As Object = ext - 3
-            If InStr(FilePath, "\") = 0 Then Return Environment.SystemDirectory + "\system32\shell32.dll"
+            If InStr(FilePath, "\") = 0 Then Return Environment.SystemDirectory + "\shell32.dll"
             ' The kept length works out to the position of ".exe" plus 3, so the cut ends right
             ' after ".exe". For "\"C:\x.exe\"" this is Substring(1, 8), which gives "C:\x.exe"
             ' without the quote.

@@ -62,7 +62,6 @@ Public Class MonitorWin
 
     ''' <summary>
     ''' The value name from the last RegLocationOnly: the last field of tmp5 (command;value name).
-    ''' tmp9 is cut by the length of tmp8, which JustTheExe or "Unknown.exe" may have changed.
     ''' </summary>
     Private Function ValueNameOf() As String
         Return Mid(CStr(tmp5), InStrRev(CStr(tmp5), ";") + 1)

@@ -228,6 +228,13 @@ Public Module JobTests
         SelectRow(Defender.startList, "NoSuch")
         Defender.RunProgramNowToolStripMenuItem.PerformClick()
         Check(Dialogs.Seen.Count = 1 AndAlso Dialogs.Seen(0).Contains("could not be run"), "failure reported")
+        ' In the search results the button runs the result's own program.
+        Defender.TextBox10.Text = "NoSuch"
+        SelectRow(Defender.ListView5, "NoSuch")
+        Defender.ListView5.Focus()
+        Defender.ToolStripButton12.PerformClick()
+        Check(Not WaitFor(Function() IO.File.Exists(Mark), 1) And Dialogs.Seen.Last().Contains("could not start"), "the result's program, not the main list's")
+        Defender.TextBox10.Text = ""
     End Sub
 
     Public Sub Test07_Create()
@@ -297,6 +304,14 @@ Public Module JobTests
         Dialogs.Answer(New Action(Of Form)(Sub(f) Shown = CStr(CType(f, Create).StartPlace.SelectedItem)))
         Defender.ToolStripButton30.PerformClick()
         Same("Start menu: CURRENT USER", Shown)
+        ' A row that cannot be read: the message, and no dialog.
+        Defender.startList.Items.Add("bare").SubItems.Add("C:\Tools\bare.exe")
+        SelectRow(Defender.startList, "bare")
+        Dialogs.Seen.Clear()
+        Defender.ToolStripButton30.PerformClick()
+        Application.DoEvents()
+        Check(Dialogs.Seen.Count = 1 AndAlso Dialogs.Seen(0).Contains("Can not edit"), "refused: " & String.Join("; ", Dialogs.Seen))
+        Check(Not Defender.EditIt, "not left in edit mode")
         ' That edit was closed by the dialog's X: New Entry creates, and the selected row stays.
         SelectRow(Defender.startList, "EdApp2")
         Defender.ToolStripButton14.PerformClick()
@@ -594,6 +609,9 @@ Public Module JobTests
             Same("Print Spooler,Windows Time", Names())
             Raise(L, "OnColumnClick", New ColumnClickEventArgs(0))
             Same("Windows Time,Print Spooler", Names(), "reversed")
+            ' A click with the stored row past the list's end leaves the window.
+            Defender.ServSelIndex = L.Items.Count
+            Raise(L, "OnMouseUp", Mouse())
         Finally
             Defender.TabControl1.SelectedIndex = 0
         End Try

@@ -106,6 +106,13 @@ Public Module RuleTests
             Same(c(4), Read(c(0), c(2), c(3)), c(3) & " enabled from the refreshed list")
             Check(Read(Registry.CurrentUser, Store & c(1) & c(2), c(3)) Is Nothing, c(3) & " store emptied")
         Next
+        ' A row whose root label names no hive is left as it is, its store copy kept.
+        Put(Registry.CurrentUser, Store & "HKEY_CURRENT_USER\" & RunKey, "NoHive", "C:\Tools\no.exe")
+        Dim NoHive As ListViewItem = Defender.startList.Items.Add("NoHive")
+        NoHive.SubItems.Add("C:\Tools\no.exe") : NoHive.SubItems.Add(Store & "HKEY_CURRENT_USER\" & RunKey) : NoHive.SubItems.Add("WinLog")
+        Defender.ReEnable(Defender.startList, NoHive.Index)
+        Same("C:\Tools\no.exe", Read(Registry.CurrentUser, Store & "HKEY_CURRENT_USER\" & RunKey, "NoHive"), "store copy kept")
+        Same(Store & "HKEY_CURRENT_USER\" & RunKey, NoHive.SubItems(2).Text, "row unchanged")
         ' A row already pointing at the store is only deleted from there.
         Tick(Defender.startList, "LmApp", False)
         Defender.RefreshAll()
@@ -140,6 +147,14 @@ Public Module RuleTests
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce")
         Delete("OnceDel")
         Check(SeenText("unable to remove registry entry"), "missing key reported")
+        ' A ticked row whose value was removed by another program: a message, the list read again.
+        Put(Registry.LocalMachine, RunKey, "LmGone", "C:\p\gone.exe")
+        Defender.RefreshAll()
+        Registry.LocalMachine.OpenSubKey(RunKey, True).DeleteValue("LmGone")
+        Dialogs.Seen.Clear()
+        Delete("LmGone")
+        Check(SeenText("unable to remove registry entry"), "missing value reported")
+        Check(Row(Defender.startList, "LmGone") Is Nothing, "list refreshed")
         ' A startup-folder row (a full file path in column 3) whose file is gone, added as
         ' GetStartup adds it.
         Dim Lnk As ListViewItem = Defender.startList.Items.Add("gone.lnk")
@@ -169,14 +184,14 @@ Public Module RuleTests
         Delete("explorer.exe")
         Check(SeenText("Windows shell"), "explorer.exe refused")
         Same("explorer.exe C:\p\a.exe C:\q\b.exe C:\r\c.exe", ShellValue())
-        ' A ticked shell row leaves Shell; the kept tokens come out reversed.
+        ' A ticked shell row leaves Shell; the kept tokens keep their order.
         Delete("b.exe")
-        Same("C:\r\c.exe C:\p\a.exe explorer.exe", ShellValue())
+        Same("explorer.exe C:\p\a.exe C:\r\c.exe", ShellValue())
         Check(Read(Registry.CurrentUser, WinLogKey, "C:\q\b.exe") Is Nothing, "deleting records nothing")
         ' An unticked shell row exists only as its WinLog record.
         Delete("C:\old\z.exe")
         Check(Read(Registry.CurrentUser, WinLogKey, "C:\old\z.exe") Is Nothing, "WinLog record deleted")
-        Same("C:\r\c.exe C:\p\a.exe explorer.exe", ShellValue())
+        Same("explorer.exe C:\p\a.exe C:\r\c.exe", ShellValue())
         ' An Auto Block row: its HKLM key goes, and the monitor no longer filters it.
         Check(Defender.ListBox1.Items.Contains("blk.exe"), "filter listed")
         Delete("blk.exe")
@@ -193,17 +208,17 @@ Public Module RuleTests
         Tick(Defender.startList, "explorer.exe", False)
         Check(SeenText("Windows shell"), "explorer.exe refused with a message")
         Same("explorer.exe C:\p\a.exe C:\q\b.exe C:\r\c.exe D:\b.exe", ShellValue())
-        ' Disabling drops every token containing the name and reverses the kept ones.
+        ' Disabling drops only the row's own command and keeps the others in their order.
         Defender.RefreshAll()
         Tick(Defender.startList, "b.exe", False)
-        Same("C:\r\c.exe C:\p\a.exe explorer.exe", ShellValue())
+        Same("explorer.exe C:\p\a.exe C:\r\c.exe D:\b.exe", ShellValue())
         Same("C:\q\b.exe", Read(Registry.CurrentUser, WinLogKey, "C:\q\b.exe"), "recorded in WinLog")
         Check(Read(Registry.CurrentUser, WinLogKey, "D:\b.exe") Is Nothing, "only the unticked row recorded")
         ' Enabling the WinLog row appends it and removes the record.
         Defender.RefreshAll()
         Same(2, GroupOf(Defender.startList, "C:\q\b.exe"))
         Tick(Defender.startList, "C:\q\b.exe", True)
-        Same("C:\r\c.exe C:\p\a.exe explorer.exe C:\q\b.exe", ShellValue())
+        Same("explorer.exe C:\p\a.exe C:\r\c.exe D:\b.exe C:\q\b.exe", ShellValue())
         Check(Read(Registry.CurrentUser, WinLogKey, "C:\q\b.exe") Is Nothing, "record removed")
         ' A single token is never removed.
         SetShell("C:\p\a.exe")
@@ -243,6 +258,10 @@ Public Module RuleTests
         Same("C:\p\x.exe", ModGen.tmp8)
         Same("App", ModGen.tmp9)
         Same("x.exe", ModGen.tmp6)
+        ' A quoted command with arguments: the value name is still the last field.
+        ModGen.RegLocationOnly("A;B;""C:\p q\x.exe"" /s;App")
+        Same("C:\p q\x.exe", ModGen.tmp8)
+        Same("App", ModGen.tmp9)
         ' No .exe in the command: Unknown.exe.
         ModGen.RegLocationOnly("A;B;C:\p\run.bat;App")
         Same("Unknown.exe", ModGen.tmp8)
@@ -273,7 +292,7 @@ Public Module RuleTests
         Same("C:\x.exe", ModGen.Stripper("C:\x.exe /s"), "drive path")
         Same("C:\Program Files\x.exe", ModGen.Stripper("""C:\Program Files\x.exe"" /s"), "quoted path")
         Same("C:\P\X.EXE", ModGen.Stripper("C:\P\X.EXE -a"), "upper-case .EXE")
-        Same(Environment.SystemDirectory & "\system32\shell32.dll", ModGen.Stripper("notepad.exe"), "no folder")
+        Same(Environment.SystemDirectory & "\shell32.dll", ModGen.Stripper("notepad.exe"), "no folder")
     End Sub
 
     Public Sub TestJustTheExe()
@@ -362,6 +381,16 @@ Public Module RuleTests
             File.Delete(ListFile)
         End Try
         Check(Row(Defender.startList, "LmSave").Checked, "back to the live list")
+        ' A saved line with too few fields is reported, and the list draws again.
+        File.WriteAllText(ListFile, "Short;C:\p\s.exe" & vbCrLf)
+        Try
+            Defender.ToolStripButton20.PerformClick()
+            Check(SeenText("Error loading file"), "reported")
+            Check(Not CBool(GetType(ListView).GetField("updating", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Defender.startList)), "list not left frozen")
+        Finally
+            Defender.Button3.PerformClick()
+            File.Delete(ListFile)
+        End Try
     End Sub
 
     ' ---------------------------------------------------------------- Ban file
@@ -568,6 +597,26 @@ Public Module RuleTests
         Same("other.exe", Win.FileGoogle)
         Same("C:\p\other.exe", GetRun(Registry.CurrentUser, "Other"))
         Win.Allow.PerformClick()
+        ' Without the HKU .DEFAULT Run key, the machine-wide keys are still watched.
+        Registry.Users.DeleteSubKeyTree(HuRunKey)
+        Baseline()
+        SetRun(Registry.LocalMachine, "LmNew", "C:\p\lmnew.exe")
+        Scan()
+        Check(Win.Visible And Win.FileGoogle = "lmnew.exe", "machine-wide entry asked about")
+        Win.Allow.PerformClick()
+        ' A new shortcut whose target is missing is asked about, and the timer runs again.
+        Dim Lnk As Object = New IWshRuntimeLibrary.WshShell().CreateShortcut(CStr(Read(Registry.LocalMachine, "Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders", "Common Start Menu")) & "\Programs\Startup\gone.lnk")
+        Lnk.TargetPath = "C:\gone\gone.exe"
+        Lnk.Save()
+        Try
+            Defender.StartMenuCheck()
+            Defender.CompareStartMenu()
+            Check(Win.Visible And Defender.Timer1.Enabled, "shortcut asked about, timer on")
+        Finally
+            Defender.Timer1.Enabled = False
+            File.Delete(Lnk.FullName)
+            HideAlert()
+        End Try
         ' After Stop Monitoring from the tray menu nothing is reported.
         Try
             Defender.StartMonitoringToolStripMenuItem.PerformClick()
