@@ -41,6 +41,7 @@ Public Class Create
                 Public szTypeName As String
     End Structure
     Private Declare Auto Function SHGetFileInfo Lib "shell32.dll" (ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Int32, ByVal uFlags As Int32) As IntPtr
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
     Dim strKeyAllUsers As String
     Public DelayedStart As String
 
@@ -123,7 +124,9 @@ Public Class Create
                     End If
                     ' With no delay the shortcut goes into the all-users Startup folder. With a
                     ' delay it goes into the AllUsers folder beside the application.
-                    appiconpath = CStr(Global.Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders").GetValue("Common Start Menu"))
+                    Dim ShellFolders As Global.Microsoft.Win32.RegistryKey = Global.Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders")
+                    appiconpath = CStr(ShellFolders.GetValue("Common Start Menu"))
+                    ShellFolders.Close()
                     If Seconds.Value = 0 And minutes.Value = 0 And hours.Value = 0 Then
                         appiconpath &= "\Programs\Startup\"
                     Else
@@ -223,8 +226,9 @@ Public Class Create
     End Sub
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         TargetFileD.Filter = "Application Files|*.exe|All Files|*.*"
-        TargetFileD.ShowDialog()
-        ' An empty FileName means no file was picked, so the icon and fields are left unchanged.
+        ' A cancelled dialog, or an empty FileName, means no file was picked, so the icon and
+        ' fields are left unchanged.
+        If TargetFileD.ShowDialog() <> DialogResult.OK Then Exit Sub
         If TargetFileD.FileName = "" Then Exit Sub
         Dim thisVersion As FileVersionInfo = FileVersionInfo.GetVersionInfo(TargetFileD.FileName)
         imlLargeListView.Images.Clear()
@@ -253,7 +257,11 @@ Public Class Create
         ' added instead, so the list still holds one image.
         Try
             retVal = SHGetFileInfo(strFileName, 0, shfi, Marshal.SizeOf(shfi), SHGFI_ICON Or SHGFI_LARGEICON)
-            bmpIcon = System.Drawing.Icon.FromHandle(shfi.hIcon).ToBitmap
+            ' The bitmap is a copy, so the icon and the shell's handle are freed.
+            Dim ShellIcon As Icon = System.Drawing.Icon.FromHandle(shfi.hIcon)
+            bmpIcon = ShellIcon.ToBitmap
+            ShellIcon.Dispose()
+            DestroyIcon(shfi.hIcon)
         Catch ex As Exception
             bmpIcon = New Bitmap(32, 32)
         End Try

@@ -327,6 +327,8 @@ Partial Public Class Form1
                 Res = SHGetFileInfo(ModGen.Stripper(SelectedItem.SubItems.Item(1).Text), 0, SFI, Marshal.SizeOf(SFI), SHGFI_ICON Or SHGFI_SMALLICON)
                 IconObj = Icon.FromHandle(SFI.hIcon)
                 imlFolders.Images.Add(IconObj)
+                ' The list keeps its own copy, so the shell's handle is freed.
+                DestroyIcon(SFI.hIcon)
                 ' One image is added per item in list order, so each item's ImageIndex equals its
                 ' position in imlFolders.
                 nOdx = Cnt
@@ -340,6 +342,8 @@ Partial Public Class Form1
                 Res = SHGetFileInfo(CStr(sysFileWin + "system32\shell32.dll"), 0, SFI, Marshal.SizeOf(SFI), SHGFI_ICON Or SHGFI_SMALLICON)
                 IconObj = Icon.FromHandle(SFI.hIcon)
                 imlFolders.Images.Add(IconObj)
+                ' The list keeps its own copy, so the shell's handle is freed.
+                DestroyIcon(SFI.hIcon)
                 nOdx = Cnt
                 SelectedItem.ImageIndex = nOdx
                 Cnt += 1
@@ -378,15 +382,14 @@ Partial Public Class Form1
                     If rKey IsNot Nothing Then
                         Try
                             rKey.DeleteValue(wlist.Items(SeliNdx).SubItems.Item(0).Text)
-                            rKey.Close()
 
                         Catch ex As Exception
-                            ' When the delete fails, the message is shown but the backup below is
-                            ' still written and the row grayed.
+                            ' When the delete fails, the message is shown but the row is still
+                            ' grayed.
                             MsgBox("There was an error and the entry could not be removed", MsgBoxStyle.Exclamation)
                         End Try
-                        'Create disabled Key
-                        wlist.Items.Item(SeliNdx).SubItems.Item(2).Text = "Software\Startup Defender\" + Selected + wlist.Items(SeliNdx).SubItems.Item(2).Text.ToString
+                        rKey.Close()
+                        ' The row already points at the store, so its path is kept.
                         wlist.Items.Item(SeliNdx).ForeColor = Color.Gray
                         wlist.Update()
                     End If
@@ -396,10 +399,10 @@ Partial Public Class Form1
                     If rKey IsNot Nothing Then
                         Try
                             rKey.DeleteValue(wlist.Items(SeliNdx).SubItems.Item(0).Text)
-                            rKey.Close()
                         Catch ex As Exception
                             MsgBox("There was an error and the entry could not be removed", MsgBoxStyle.Exclamation)
                         End Try
+                        rKey.Close()
                     End If
                     'add Disabled DisabledKey
                     If ShellLinkTest.SaveEdit = False Then
@@ -432,13 +435,13 @@ Partial Public Class Form1
                     rKeyU = Registry.CurrentUser
                     rKey = rKeyU.OpenSubKey(wlist.Items(SeliNdx).SubItems.Item(2).Text.ToString, True)
                     If rKey IsNot Nothing Then
-                        'Delete Entry
-                        rKey.DeleteValue(wlist.Items(SeliNdx).SubItems.Item(0).Text)
+                        'Delete Entry (a copy already gone is no error)
+                        rKey.DeleteValue(wlist.Items(SeliNdx).SubItems.Item(0).Text, False)
                         rKey.Close()
                     Else
                         MsgBox("There was an error and the entry could not be removed", MsgBoxStyle.Exclamation)
                     End If
-                    wlist.Items.Item(SeliNdx).SubItems.Item(2).Text = "Software\Startup Defender\" + Selected + wlist.Items(SeliNdx).SubItems.Item(2).Text.ToString
+                    ' The row already points at the store, so its path is kept.
                     wlist.Items.Item(SeliNdx).ForeColor = Color.Gray
                     wlist.Update()
                 Else
@@ -447,10 +450,10 @@ Partial Public Class Form1
                     If rKey IsNot Nothing Then
                         Try
                             rKey.DeleteValue(wlist.Items(SeliNdx).SubItems.Item(0).Text)
-                            rKey.Close()
                         Catch ex As Exception
                             MsgBox("There was an error and the entry could not be removed", MsgBoxStyle.Exclamation)
                         End Try
+                        rKey.Close()
                     End If
                     'Disable
                     If ShellLinkTest.SaveEdit = False Then

@@ -23,7 +23,9 @@ Partial Public Class Form1
             Dim username As String = Environment.UserName
             ' This is the all-users Start Menu folder taken from HKLM. If the key is missing, the
             ' call throws and the Catch below handles it.
-            Dim path As String = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders").GetValue("Common Start Menu"))
+            Dim ShellFolders As RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders")
+            Dim path As String = CStr(ShellFolders.GetValue("Common Start Menu"))
+            ShellFolders.Close()
             ' Changes are written only for a mouse-driven check outside of loading. RefreshAll
             ' sets Loading while it fills the list, so check states set while filling never reach
             ' the registry or disk.
@@ -70,10 +72,10 @@ Partial Public Class Form1
                                 ' After re-enabling, the WinLog record of the disabled command is
                                 ' removed.
                                 objStartup.DeleteValue(startList.Items(e.Index).SubItems(1).Text)
-                                objStartup.Close()
                             Catch myerror As Exception
                                 MsgBox("There was an error and the entry could not be removed", MsgBoxStyle.Exclamation)
                             End Try
+                            objStartup.Close()
                         End If
                     Else
                         ' An entry is removed only when Shell holds more than one token, so the
@@ -387,7 +389,7 @@ Partial Public Class Form1
                     If objStartup Is Nothing Then
                         MsgBox("Error, unable to remove registry entry.", MsgBoxStyle.Exclamation)
                     Else
-                        objStartup.DeleteValue(wlist.Items(SelIndex).SubItems(0).Text)
+                        objStartup.DeleteValue(wlist.Items(SelIndex).SubItems(0).Text, False)
                         objStartup.Close()
                     End If
                 Else
@@ -402,7 +404,7 @@ Partial Public Class Form1
                         If objStartup Is Nothing Then
                             MsgBox("Error, unable to remove registry entry.", MsgBoxStyle.Exclamation)
                         Else
-                            objStartup.DeleteValue(wlist.Items(SelIndex).SubItems(0).Text)
+                            objStartup.DeleteValue(wlist.Items(SelIndex).SubItems(0).Text, False)
                             objStartup.Close()
                         End If
                     ElseIf InStr(WholeReg, "MACHINE") Then
@@ -413,7 +415,7 @@ Partial Public Class Form1
                         If objStartup Is Nothing Then
                             MsgBox("Error, unable to remove registry entry.", MsgBoxStyle.Exclamation)
                         Else
-                            objStartup.DeleteValue(wlist.Items(SelIndex).SubItems(0).Text)
+                            objStartup.DeleteValue(wlist.Items(SelIndex).SubItems(0).Text, False)
                             objStartup.Close()
                         End If
                     ElseIf InStr(WholeReg, "HKEY_USER") Then
@@ -424,7 +426,7 @@ Partial Public Class Form1
                         If objStartup Is Nothing Then
                             MsgBox("Error, unable to remove registry entry.", MsgBoxStyle.Exclamation)
                         Else
-                            objStartup.DeleteValue(wlist.Items(SelIndex).SubItems(0).Text)
+                            objStartup.DeleteValue(wlist.Items(SelIndex).SubItems(0).Text, False)
                             objStartup.Close()
                         End If
                     End If
@@ -519,8 +521,8 @@ Partial Public Class Form1
     End Sub
 
     Sub GoogleIt(ByVal GWhat As String)
-        If OpenedOnDesktop("http://www.google.com.au/search?q=" & GWhat) Then Exit Sub
-        System.Diagnostics.Process.Start("http://www.google.com.au/search?q=" & GWhat)
+        If OpenedOnDesktop("http://www.google.com.au/search?q=" & Uri.EscapeDataString(GWhat)) Then Exit Sub
+        System.Diagnostics.Process.Start("http://www.google.com.au/search?q=" & Uri.EscapeDataString(GWhat))
     End Sub
 
     ''' <summary>

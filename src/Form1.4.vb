@@ -200,7 +200,7 @@ TimerRestart:
         'If requested then Load the Local Machine Run Lists
         'The following allows anyone but admin to change so have unmouted the code for testing
         ModReg.GetRootKeyAndPath("My Computer\HKEY_USERS\.DEFAULT\Software\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
-        key = RootKey.OpenSubKey(strPath, True)
+        key = RootKey.OpenSubKey(strPath)
         If Not key Is Nothing Then
             theSubValueNames = CType(key.GetValueNames(), String())
             key.Close()
@@ -220,7 +220,7 @@ TimerRestart:
             '++++++++++++++HKEY_LOCAL_MACHINE RUN
             'Run HKEY_LOCAL_MACHINE
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
-            key = RootKey.OpenSubKey(strPath, True)
+            key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
                 theSubValueNames = CType(key.GetValueNames(), String())
                 key.Close()
@@ -236,7 +236,7 @@ TimerRestart:
             End If
             'RunOnce Check
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce\", RootKey, strPath)
-            key = RootKey.OpenSubKey(strPath, True)
+            key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
                 theSubValueNames = CType(key.GetValueNames(), String())
                 key.Close()
@@ -254,7 +254,7 @@ TimerRestart:
             '++++++++++++++HKEY_LOCAL_MACHINE RUNOnceEX
             'Run HKEY_LOCAL_MACHINE
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnceEx\", RootKey, strPath)
-            key = RootKey.OpenSubKey(strPath, True)
+            key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
                 theSubValueNames = CType(key.GetValueNames(), String())
                 key.Close()
@@ -272,7 +272,7 @@ TimerRestart:
             '++++++++++++++HKEY_LOCAL_MACHINE RUNSERVICES()
             'Run HKEY_LOCAL_MACHINE
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\RunServices\", RootKey, strPath)
-            key = RootKey.OpenSubKey(strPath, True)
+            key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
                 theSubValueNames = CType(key.GetValueNames(), String())
                 key.Close()
@@ -293,7 +293,7 @@ TimerRestart:
             'This is a little un tidy
             '++++++++++++++HKEY_LOCAL_MACHINE RUNServices_X64
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
-            key = RootKey.OpenSubKey(strPath, True)
+            key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
                 theSubValueNames = CType(key.GetValueNames(), String())
                 key.Close()
@@ -309,7 +309,7 @@ TimerRestart:
             End If
             'X64 RunOnce Check
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\RunOnce\", RootKey, strPath)
-            key = RootKey.OpenSubKey(strPath, True)
+            key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
                 theSubValueNames = CType(key.GetValueNames(), String())
                 key.Close()
@@ -491,7 +491,7 @@ TimerRestart:
         'If requested then Load the Local Machine Run Lists
         'The following allows anyone but admin to change so have unmouted the code for testing
         ModReg.GetRootKeyAndPath("My Computer\HKEY_USERS\.DEFAULT\Software\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
-        key = RootKey.OpenSubKey(strPath, True)
+        key = RootKey.OpenSubKey(strPath)
         If Not key Is Nothing Then
             theSubValueNames = CType(key.GetValueNames(), String())
             key.Close()

@@ -79,7 +79,8 @@ Partial Public Class Form1
                 myicon = ExtractIcon(IntPtr.Zero, proc.MainModule.FileName, 0)
                 theicon = Icon.FromHandle(Me.myicon)
                 processImg.Images.Add(theicon)
-                LWL.ImageIndex = xxc
+                ' The icon just added is the last image, after the preset ones.
+                LWL.ImageIndex = processImg.Images.Count - 1
                 xxc = xxc + 1
 
             Catch ex As Exception
@@ -221,7 +222,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' strState must be exactly "Start", "Stop", "Pause" or "Resume", matched case-sensitively.
     ''' strServiceName is compared with the WMI Name property, which is the service's key name, not
-    ''' its display name.
+    ''' its display name. True is returned once the call is made on the named service.
     ''' </summary>
     Function ServicesState(ByVal strState As String, ByVal strServiceName As String) As Boolean
         Const SERVICE_STATE As String = "Win32_Service"
@@ -249,6 +250,7 @@ Partial Public Class Form1
                             instanceIncludeDLL.InvokeMethod("ResumeService", Nothing, Nothing)
 
                     End Select
+                    ServicesState = True
 
                     ' The loop stops at the first matching service even when strState matched no
                     ' case.
@@ -534,7 +536,9 @@ Partial Public Class Form1
         ListView1.Items.Clear()
         Dim filenum As Integer = FreeFile()
         FileOpen(filenum, "net.log", OpenMode.Input)
-        ' The first four lines are treated as headers and skipped.
+        ' The first four lines are treated as headers and skipped. A log shorter than that ends
+        ' the read, and the file is still closed.
+        On Error GoTo finished
         Dim header1 As String = LineInput(filenum)
         Dim header2 As String = LineInput(filenum)
         Dim cols As String = LineInput(filenum)

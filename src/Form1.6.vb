@@ -186,8 +186,8 @@ Partial Public Class Form1
     Private Sub ToolStripButton20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton20.Click
         RestoreItem = True
         ' Shrinks the list by 40 pixels and moves it to top 100 to make room while restored items
-        ' are shown.
-        startList.Height = startList.Height - 40
+        ' are shown. A list already at top 100 keeps its height.
+        If startList.Top <> 100 Then startList.Height = startList.Height - 40
         startList.Left = 0
         startList.Top = 100
         LoadBasic(startList, Application.ExecutablePath & "list.se")

@@ -51,7 +51,9 @@ Partial Public Class Form1
         Dim CommonStartFolder As String
         ' The common Start Menu path is read from HKLM Shell Folders on every check event, even
         ' when nothing else happens.
-        CommonStartFolder = My.Computer.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders").GetValue("Common Start Menu")
+        Dim ShellFolders As RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders")
+        CommonStartFolder = ShellFolders.GetValue("Common Start Menu")
+        ShellFolders.Close()
         Dim CheckCount As Integer
 
         ' Only user clicks act here: MouseUp sets MouseClicked, and it is cleared at the end, so
@@ -110,12 +112,12 @@ Partial Public Class Form1
                             Else
                                 Try
                                     findkey.DeleteValue(ListView5.Items(e.Index).SubItems(1).Text)
-                                    findkey.Close()
 
                                 Catch ex As Exception
                                     MsgBox("There was an error and the entry could not be removed", vbExclamation)
 
                                 End Try
+                                findkey.Close()
                             End If
 
                         Else
@@ -377,8 +379,8 @@ Partial Public Class Form1
     Private Sub Button3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button3.Click
         RestoreItem = False
         ' Grows the list by 40 pixels and moves it to the top-left before running
-        ' ToolStripButton11.
-        startList.Height = startList.Height + 40
+        ' ToolStripButton11. A list already at top 60 keeps its height.
+        If startList.Top <> 60 Then startList.Height = startList.Height + 40
         startList.Left = 0
         startList.Top = 60
         ToolStripButton11.PerformClick()

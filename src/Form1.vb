@@ -177,10 +177,9 @@ Partial Public Class Form1
         GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
         Dim lvitem As ListViewItem
         Dim l As ListViewItem.ListViewSubItem
-        ' Opening with True requests write access, so listing an HKLM key also needs write
-        ' permission there. When the key is absent, Nothing is returned and the section is
-        ' skipped.
-        Dim Skey As Microsoft.Win32.RegistryKey = RootKey.OpenSubKey(strPath, True)
+        ' The key is opened read-only, so listing an HKLM key needs only read access there.
+        ' When the key is absent, Nothing is returned and the section is skipped.
+        Dim Skey As Microsoft.Win32.RegistryKey = RootKey.OpenSubKey(strPath)
         Dim Svalue() As String
         If Not Skey Is Nothing Then
             Svalue = Skey.GetValueNames
@@ -207,7 +206,7 @@ Partial Public Class Form1
         Next t
 nextstep1:
         GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce\", RootKey, strPath)
-        Skey = RootKey.OpenSubKey(strPath, True)
+        Skey = RootKey.OpenSubKey(strPath)
         If Not Skey Is Nothing Then
             Svalue = Skey.GetValueNames
             Skey.Close()
@@ -226,7 +225,7 @@ nextstep1:
         Next t
 Skip1:
         GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnceEx\", RootKey, strPath)
-        Skey = RootKey.OpenSubKey(strPath, True)
+        Skey = RootKey.OpenSubKey(strPath)
         If Not Skey Is Nothing Then
             Svalue = Skey.GetValueNames
             Skey.Close()
@@ -245,7 +244,7 @@ Skip1:
         Next t
 Skip2:
         GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\RunServices\", RootKey, strPath)
-        Skey = RootKey.OpenSubKey(strPath, True)
+        Skey = RootKey.OpenSubKey(strPath)
         If Not Skey Is Nothing Then
             Dim Svalue223() As String
             Svalue223 = Skey.GetValueNames
@@ -265,7 +264,7 @@ Skip2:
         End If
 skip3:
         GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows NT\CurrentVersion\Winlogon\", RootKey, strPath)
-        Skey = RootKey.OpenSubKey(strPath, True)
+        Skey = RootKey.OpenSubKey(strPath)
         If Not Skey Is Nothing Then
             Dim Svalue123() As String
             Svalue123 = Skey.GetValueNames
@@ -314,7 +313,7 @@ skip3:
         End If
 Skip4:
         GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
-        Skey = RootKey.OpenSubKey(strPath, True)
+        Skey = RootKey.OpenSubKey(strPath)
         If Not Skey Is Nothing Then
             Svalue = Skey.GetValueNames
             Skey.Close()
@@ -380,7 +379,7 @@ skip2:
         Next t
 skip3:
         GetRootKeyAndPath("My Computer\HKEY_USERS\.DEFAULT\Software\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
-        Skey = RootKey.OpenSubKey(strPath, True)
+        Skey = RootKey.OpenSubKey(strPath)
         If Not Skey Is Nothing Then
             Svalue = Skey.GetValueNames
             Skey.Close()
@@ -424,6 +423,7 @@ theend:
                 GetDisabled(vall & "\" & regset)
             Next
             If rootKeyc.SubKeyCount = 0 Then
+                rootKeyc.Close()
                 rootKeyc = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(vall, True)
                 If Not rootKeyc Is Nothing Then
                     Svalueb = rootKeyc.GetValueNames
@@ -462,6 +462,8 @@ theend:
                         End If
                     Next c
                 End If
+            Else
+                rootKeyc.Close()
             End If
         Catch ex As Exception
 
@@ -517,6 +519,7 @@ theend:
         ' DeleteValue call throws.
         Dim Dkey As Object = RRoot.OpenSubKey(DPath, True)
         Dkey.DeleteValue(wlist.Items(SelectIndex).SubItems(0).Text)
+        Dkey.Close()
     End Sub
 
     Public Sub RemoveEnabled(ByVal wlist As ListView, ByVal SeleNdx As Integer)
@@ -529,7 +532,7 @@ theend:
             strPath = wlist.Items(SeleNdx).SubItems(2).Text.Substring(45, (Len(wlist.Items(SeleNdx).SubItems(2).Text) - 45))
             ROKE = Microsoft.Win32.Registry.LocalMachine
         ElseIf InStr(REnable, "HKEY_USER") Then
-            strPath = wlist.Items(SeleNdx).SubItems(2).Text.Substring(36, (Len(wlist.Items(SeleNdx).SubItems(2).Text) - 46))
+            strPath = wlist.Items(SeleNdx).SubItems(2).Text.Substring(36, (Len(wlist.Items(SeleNdx).SubItems(2).Text) - 36))
             ROKE = Microsoft.Win32.Registry.Users
         End If
         Dim RV As String = wlist.Items(SeleNdx).SubItems(0).Text

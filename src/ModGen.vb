@@ -37,6 +37,7 @@ Module ModGen
         Dim RegString As String
         Dim sr As New System.IO.StreamReader(sInFile)
         RegString = sr.ReadLine
+        sr.Close()
         ' Only the first line is checked. An empty file makes ReadLine return Nothing, so the
         ' result is False.
         If InStr(1, RegString, CStr(ChrW(0)), CompareMethod.Binary) <> 0 Then
@@ -53,12 +54,12 @@ Module ModGen
 
     End Function
     Function JustTheExe(ByVal filepath As String) As String
-        If InStr(filepath, ".exe") Then
+        If InStr(LCase(filepath), ".exe") Then
             Dim path As String = PathOnly(filepath)
             Dim file As String = FileOnly(filepath)
-            ' This keeps the name up to three characters past its first '.'. For "x.exe /s",
-            ' removeamt is 2+3=5, leaving "x.exe".
-            Dim removeamt = InStr(file, ".") + 3
+            ' This keeps the name up to the end of its ".exe". For "x.exe /s", removeamt is
+            ' 2+3=5, leaving "x.exe"; a name with more dots, "my.app.exe", keeps them all.
+            Dim removeamt = InStr(LCase(file), ".exe") + 3
             Dim newfile = file.Remove(removeamt, Len(file) - removeamt)
             JustTheExe = path & "\" & newfile
             ' If ':' is not the second character, the first character is dropped. This strips the
@@ -123,7 +124,7 @@ Module ModGen
             ' "Unknown.exe".
             tmp8 = JustTheExe(tmp5.remove(tmp7 - 1, ((Len(tmp5) - tmp7) + 1)))
 
-            If InStr(tmp8, ".exe") < 1 Then
+            If InStr(LCase(tmp8), ".exe") < 1 Then
                 tmp8 = "Unknown.exe"
             End If
         Catch ex As Exception

@@ -39,10 +39,11 @@ Module ModReg
         Dim ValueType As Integer = GetValueType(hKey, strPath, strValue)
 
         ' Expandable strings are read natively when DontExpand is set, because
-        ' RegistryKey.GetValue expands %VAR% references by default. Types above 2 (binary, DWORD,
-        ' multi-string) are also read natively. A missing value reports type 0 and falls through
-        ' to the managed branch, which returns "".
-        If DontExpand Or ValueType > 2 Then
+        ' RegistryKey.GetValue expands %VAR% references by default. Types above 2 (binary,
+        ' multi-string) are also read natively, but a DWORD (4) goes to the managed branch, which
+        ' gives its number as text. A missing value reports type 0 and falls through to the
+        ' managed branch, which returns "".
+        If DontExpand Or (ValueType > 2 And ValueType <> 4) Then
 
             Dim lResult, lHandle As Integer, lResLen As Integer
             Dim Buffer As String
@@ -75,15 +76,16 @@ Module ModReg
             If lResult = 0 Then
                 Buffer = New String(" "c, lResLen)
                 lResult = RegQueryValueEx(lHandle, strValue, 0, 0, Buffer, lResLen)
-                GetSettingString = Buffer
+                ' The data ends in its terminating null(s), which are not part of the text.
+                GetSettingString = Buffer.TrimEnd(Chr(0))
             End If
 
             lResult = RegCloseKey(lHandle)
 
         Else
 
-            ' Opening with writable True means a read needs write access to the key.
-            Dim regkey As RegistryKey = hKey.OpenSubKey(strPath, True)
+            ' Opened read-only, so a read needs only read access to the key.
+            Dim regkey As RegistryKey = hKey.OpenSubKey(strPath)
             If Not regkey Is Nothing Then
                 GetSettingString = regkey.GetValue(strValue, "")
                 If GetSettingString.Length = 0 And strValue.Length = 0 Then GetSettingString = "" ' (value not set)
@@ -130,9 +132,8 @@ Module ModReg
 
         regkey = hKey.OpenSubKey(strPath, True)
         If Not regkey Is Nothing Then
-            ' The default "" cannot convert to Byte(), so a missing or non-binary value throws. A
-            ' missing key returns Nothing.
-            GetSettingByte = CType(regkey.GetValue(strValue, ""), Byte())
+            ' A missing value, like a missing key, returns Nothing. A non-binary value throws.
+            GetSettingByte = CType(regkey.GetValue(strValue, Nothing), Byte())
             regkey.Close()
         Else
             GetSettingByte = b
@@ -196,10 +197,13 @@ Module ModReg
 
         regkey = hKey.OpenSubKey(strPath, True)
         If Not regkey Is Nothing Then
-            ' RegistryKey.DeleteValue throws when the value is missing. A missing key returns
-            ' False without throwing.
-            regkey.DeleteValue(strValue)
-            regkey.Close()
+            ' RegistryKey.DeleteValue throws when the value is missing; the key is closed all the
+            ' same. A missing key returns False without throwing.
+            Try
+                regkey.DeleteValue(strValue)
+            Finally
+                regkey.Close()
+            End Try
             DeleteValue = True
         End If
 
@@ -352,9 +356,8 @@ Module ModReg
         Dim i As Integer
         Dim SubKeysArray() As String
         Dim Regkey As Microsoft.Win32.RegistryKey
-        ' The walk always opens under CurrentUser. hKey is only passed along to the recursive
-        ' calls.
-        Regkey = CurrentUser.OpenSubKey(strPath, True)
+        ' The walk opens under hKey, which is passed along to the recursive calls.
+        Regkey = hKey.OpenSubKey(strPath, True)
 
         If Not Regkey Is Nothing Then
             Dim Values As Integer = Regkey.ValueCount
@@ -377,7 +380,7 @@ Module ModReg
         ' key.
         On Error Resume Next
         Dim Regkey As Microsoft.Win32.RegistryKey
-        Regkey = hKey.OpenSubKey(strPath, True)
+        Regkey = hKey.OpenSubKey(strPath)
 
         If Not Regkey Is Nothing Then
             GetAllKeys = Regkey.GetSubKeyNames
@@ -523,8 +526,7 @@ Module ModReg
         ' set)".
         If strValue.Length = 0 And strData.Length = 0 Then strData = "(value not set)"
         ' Expandable and multi-string types go through RegSetValueEx so the value keeps the
-        ' requested type. Only the REG_SZ branch sets the result to True. The native branch
-        ' returns False whatever happens.
+        ' requested type. Each branch returns True once the value is written.
         If sType <> SaveStringType.REG_SZ Then
             Dim lResult As Integer, lHandle As Integer, lRootkey As Integer
             If hKey Is Microsoft.Win32.Registry.ClassesRoot Then
@@ -543,7 +545,11 @@ Module ModReg
                 lRootkey = &H80000004
             End If
             lResult = RegCreateKey(lRootkey, strPath, lHandle)
-            lResult = RegSetValueEx(lHandle, strValue, 0, CInt(sType), strData, strData.Length)
+            ' The data size counts the terminating null that the string is passed with; a
+            ' multi-string ends in a second one.
+            If sType = SaveStringType.REG_MULTI_SZ Then strData &= Chr(0)
+            lResult = RegSetValueEx(lHandle, strValue, 0, CInt(sType), strData, strData.Length + 1)
+            SaveSettingString = (lResult = 0)
             lResult = RegCloseKey(lHandle)
         Else
             Dim regkey As Microsoft.Win32.RegistryKey

@@ -256,6 +256,7 @@ Partial Public Class ShellLinkTest
               ByRef psfi As SHFileInfo, _
               ByVal cbFileInfo As Integer, _
               ByVal uFlags As Integer) As IntPtr
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
 
 
 #End Region
@@ -536,6 +537,8 @@ Registry:
             If ic IsNot Nothing Then
                 picIcon.Image = ic.ToBitmap
                 ic.Dispose()
+                ' Disposing an icon made from a handle leaves the handle, so it is freed here.
+                DestroyIcon(fi.hIcon)
             End If
 
             lblProgName.Text = FileName
@@ -553,8 +556,8 @@ Registry:
                     ' "app". FileName must be at least four characters long.
                     Dim ScurrentPath As Object = FileName.Substring(0, Len(FileName) - 4)
 
-                    ' reemplace el usario y crear una nueva variable
-                    Dim prefstr As String = Replace(Environment.GetFolderPath(Environment.SpecialFolder.Startup), Scurrentuser, "All Users")
+                    ' The all-users Startup folder, wherever the user's own profile lies
+                    Dim prefstr As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonStartup)
 
                     ' Donde se escribira el archivo
                     txtLinkLoc.Text = prefstr & "\" & ScurrentPath & ".lnk"
@@ -687,9 +690,6 @@ Registry:
         StartPlace.Items.Add("Registry: HKEY_LOCAL_MACHINE\RunServices\")
         StartPlace.Items.Add("Registry: HKEY_CURRENT_USER\Run\")
         StartPlace.Items.Add("Registry: HKEY_CURRENT_USER\RunOnce\")
-        ' The CURRENT_USER RunOnceEx and RunServices entries have no Case in
-        ' StartPlace_SelectedIndexChanged, so picking them leaves RegLocStart, RegLocFull and
-        ' StartupType as they were.
         StartPlace.Items.Add("Registry: HKEY_CURRENT_USER\RunOnceEx\")
         StartPlace.Items.Add("Registry: HKEY_CURRENT_USER\RunServices\")
 
@@ -729,6 +729,8 @@ Registry:
             If ic IsNot Nothing Then
                 picIcon.Image = ic.ToBitmap
                 ic.Dispose()
+                ' Disposing an icon made from a handle leaves the handle, so it is freed here.
+                DestroyIcon(fi.hIcon)
             End If
         End With
 
@@ -758,6 +760,8 @@ Registry:
         If ic IsNot Nothing Then
             picIcon.Image = ic.ToBitmap
             ic.Dispose()
+            ' Disposing an icon made from a handle leaves the handle, so it is freed here.
+            DestroyIcon(fi.hIcon)
         End If
 
 
@@ -839,6 +843,16 @@ Registry:
                 RegLocStart = "HKEY_CURRENT_USER\"
                 RegLocFull = "Software\Microsoft\Windows\CurrentVersion\RunOnce"
                 Form1.StartupType = "registry"
+            Case "Registry: HKEY_CURRENT_USER\RunOnceEx\"
+                SelectTypeReg()
+                RegLocStart = "HKEY_CURRENT_USER\"
+                RegLocFull = "Software\Microsoft\Windows\CurrentVersion\RunOnceEx"
+                Form1.StartupType = "registry"
+            Case "Registry: HKEY_CURRENT_USER\RunServices\"
+                SelectTypeReg()
+                RegLocStart = "HKEY_CURRENT_USER\"
+                RegLocFull = "Software\Microsoft\Windows\CurrentVersion\RunServices"
+                Form1.StartupType = "registry"
 
             Case "Start menu: ALL USERS"
                 SelectTypeFile()
@@ -897,9 +911,9 @@ Registry:
         Implements IDisposable
 
         ''' <summary>
-        ''' The ANSI interface is used, so every string crosses as LPStr in the system code page.
+        ''' The Unicode interface is used, so every string crosses as LPWStr whatever its characters.
         ''' </summary>
-        Private m_Link As IShellLinkA
+        Private m_Link As IShellLinkW
         Private m_sPath As String
         Const INFOTIPSIZE = 1024
         Const MAX_PATH = 260
@@ -918,7 +932,7 @@ Registry:
             ' The shell link object is created by CLSID, and the same object is later cast to
             ' IPersistFile for loading and saving.
             Dim t As Type = Type.GetTypeFromCLSID(clsidShellLink)
-            m_Link = CType(Activator.CreateInstance(t), IShellLinkA)
+            m_Link = CType(Activator.CreateInstance(t), IShellLinkW)
 
             m_sPath = linkPath
 
@@ -974,7 +988,7 @@ Registry:
             Get
                 If m_Link Is Nothing Then Return New IWshRuntimeLibrary.WshShell().CreateShortcut(m_sPath).TargetPath
                 Dim sb As New StringBuilder(MAX_PATH)
-                Dim wfd As WIN32_FIND_DATAA
+                Dim wfd As WIN32_FIND_DATAW
                 m_Link.GetPath(sb, sb.Capacity, wfd, SLGP_FLAGS.SLGP_UNCPRIORITY)
                 Return sb.ToString
             End Get

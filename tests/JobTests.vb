@@ -359,7 +359,7 @@ Public Module JobTests
         Environment.SetEnvironmentVariable("PATH", Bin & ":" & Environment.GetEnvironmentVariable("PATH"))
         Defender.ToolStripButton15.PerformClick()
         Check(WaitFor(Function() IO.File.Exists(Bin & "/args")), "opener started")
-        Same("1|http://www.google.com.au/search?q=Go B|", IO.File.ReadAllText(Bin & "/args"))
+        Same("1|http://www.google.com.au/search?q=Go%20B|", IO.File.ReadAllText(Bin & "/args"))
         ' The one search result is not startList's first row.
         Dim Found As String = If(Defender.startList.Items(0).Text = "GoA", "Go B", "GoA")
         Defender.TextBox10.Text = Found

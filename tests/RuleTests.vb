@@ -136,6 +136,12 @@ Public Module RuleTests
         Check(Read(Registry.CurrentUser, Store & "HKEY_CURRENT_USER\" & RunKey, "CuOff") Is Nothing, "store copy deleted")
         Check(GetRun(Registry.CurrentUser, "CuOff") Is Nothing, "not put back")
         Check(Row(Defender.startList, "CuOff") Is Nothing, "disabled row gone")
+        ' A ticked row whose value is gone already: the list is read again.
+        SetRun(Registry.CurrentUser, "GoneCu", "C:\p\gone.exe")
+        Defender.RefreshAll()
+        Registry.CurrentUser.OpenSubKey(RunKey, True).DeleteValue("GoneCu")
+        Delete("GoneCu")
+        Check(Row(Defender.startList, "GoneCu") Is Nothing, "row of a gone value removed")
         ' A ticked row whose key is gone: a message, nothing else.
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce")
         Delete("OnceDel")
@@ -247,6 +253,10 @@ Public Module RuleTests
         ModGen.RegLocationOnly("A;B;C:\p\run.bat;App")
         Same("Unknown.exe", ModGen.tmp8)
         Same("Unknown.exe", ModGen.tmp6)
+        ' An upper-case .EXE is the program all the same.
+        ModGen.RegLocationOnly("A;B;C:\P\UP.EXE /s;App")
+        Same("C:\P\UP.EXE", ModGen.tmp8)
+        Same("UP.EXE", ModGen.tmp6)
         Dim Threw As Boolean = False
         Try
             ModGen.RegLocationOnly("A;B")
@@ -280,6 +290,7 @@ Public Module RuleTests
         Same("C:\p\x.exe", ModGen.JustTheExe("C:\p\x.exe /s"))
         Same("C:\p q\x.exe", ModGen.JustTheExe("""C:\p q\x.exe"" -a"))
         Same("x.exe", ModGen.JustTheExe("x.exe"))
+        Same("C:\p\my.app.exe", ModGen.JustTheExe("C:\p\my.app.exe /s"), "a name with more dots")
         Check(ModGen.JustTheExe("C:\p\run.bat") Is Nothing, "no .exe gives Nothing")
     End Sub
 
@@ -318,6 +329,15 @@ Public Module RuleTests
         ' Every copy of the first two segments is removed.
         ModReg.GetRootKeyAndPath("C\HKEY_LOCAL_MACHINE\A\C\HKEY_LOCAL_MACHINE\B", Root, Path)
         Same("A\B", Path.TrimEnd("\"c))
+    End Sub
+
+    Public Sub TestGetSettingByte()
+        ' A binary value reads back as its bytes; a value the key does not hold, as Nothing.
+        Dim k As RegistryKey = Registry.CurrentUser.CreateSubKey(RunKey)
+        k.SetValue("Bin", New Byte() {1, 2, 3})
+        k.Close()
+        Same("1,2,3", String.Join(",", ModReg.GetSettingByte(Registry.CurrentUser, RunKey, "Bin")))
+        Check(ModReg.GetSettingByte(Registry.CurrentUser, RunKey, "NoSuch") Is Nothing, "missing value")
     End Sub
 
     ' ---------------------------------------------------------------- SaveList / LoadBasic
@@ -362,6 +382,31 @@ Public Module RuleTests
             File.Delete(ListFile)
         End Try
         Check(Row(Defender.startList, "LmSave").Checked, "back to the live list")
+    End Sub
+
+    ' ---------------------------------------------------------------- ShellLinkTest
+
+    Public Sub TestShellLinkTestRegistryPlaces()
+        ' A new entry for HKCU RunOnceEx, picked after HKCU Run, is written to RunOnceEx.
+        Const OnceEx As String = "Software\Microsoft\Windows\CurrentVersion\RunOnceEx"
+        Dim F As ShellLinkTest = Global.Startup_Defender.My.MyProject.Forms.ShellLinkTest
+        Dim Find As Func(Of String, Control) = Function(n) F.Controls.Find(n, True)(0)
+        Try
+            Defender.NewEntry = True
+            F.Show()
+            F.StartPlace.Text = "Registry: HKEY_CURRENT_USER\Run\"
+            F.StartPlace.Text = "Registry: HKEY_CURRENT_USER\RunOnceEx\"
+            Find("lblProgName").Text = "OnceExApp"
+            Find("txtTarget").Text = "C:\p\oncex.exe"
+            CType(Find("btnSave"), Button).PerformClick()
+            Same("C:\p\oncex.exe ", Read(Registry.CurrentUser, OnceEx, "OnceExApp"))
+            Check(GetRun(Registry.CurrentUser, "OnceExApp") Is Nothing, "not written to Run")
+        Finally
+            Defender.NewEntry = False
+            Defender.StartupType = Nothing
+            If Not F.IsDisposed Then F.Close()
+            Registry.CurrentUser.DeleteSubKeyTree(OnceEx, False)
+        End Try
     End Sub
 
     ' ---------------------------------------------------------------- Ban file
