@@ -25,6 +25,8 @@ Partial Public Class Form1
               System.Diagnostics.Process.GetProcesses()
         ListW.Visible = True
         ListW.Items.Clear()
+        ' The icons of the last load go with its rows.
+        processImg.Images.Clear()
         ListW.Columns.Clear()
         ' Column order is relied on elsewhere: SubItems(4) must stay the process ID, which the ban
         ' and priority handlers read.
@@ -79,8 +81,12 @@ Partial Public Class Form1
                 myicon = ExtractIcon(IntPtr.Zero, proc.MainModule.FileName, 0)
                 theicon = Icon.FromHandle(Me.myicon)
                 processImg.Images.Add(theicon)
-                LWL.ImageIndex = xxc
+                ' The icon just added is the last image.
+                LWL.ImageIndex = processImg.Images.Count - 1
                 xxc = xxc + 1
+                ' The list keeps its own copy, so each handle is freed once it is added.
+                DestroyIcon(Me.myicon)
+                myicon = IntPtr.Zero
 
             Catch ex As Exception
             End Try
@@ -221,7 +227,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' strState must be exactly "Start", "Stop", "Pause" or "Resume", matched case-sensitively.
     ''' strServiceName is compared with the WMI Name property, which is the service's key name, not
-    ''' its display name.
+    ''' its display name. True is returned once the call is made on the named service.
     ''' </summary>
     Function ServicesState(ByVal strState As String, ByVal strServiceName As String) As Boolean
         Const SERVICE_STATE As String = "Win32_Service"
@@ -249,6 +255,7 @@ Partial Public Class Form1
                             instanceIncludeDLL.InvokeMethod("ResumeService", Nothing, Nothing)
 
                     End Select
+                    ServicesState = True
 
                     ' The loop stops at the first matching service even when strState matched no
                     ' case.
@@ -535,7 +542,9 @@ Partial Public Class Form1
         ListView1.Items.Clear()
         Dim filenum As Integer = FreeFile()
         FileOpen(filenum, "net.log", OpenMode.Input)
-        ' The first four lines are treated as headers and skipped.
+        ' The first four lines are treated as headers and skipped. A log shorter than that ends
+        ' the read, and the file is still closed.
+        On Error GoTo finished
         Dim header1 As String = LineInput(filenum)
         Dim header2 As String = LineInput(filenum)
         Dim cols As String = LineInput(filenum)

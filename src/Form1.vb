@@ -423,6 +423,7 @@ theend:
                 GetDisabled(vall & "\" & regset)
             Next
             If rootKeyc.SubKeyCount = 0 Then
+                rootKeyc.Close()
                 rootKeyc = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(vall, True)
                 If Not rootKeyc Is Nothing Then
                     Svalueb = rootKeyc.GetValueNames
@@ -461,6 +462,8 @@ theend:
                         End If
                     Next c
                 End If
+            Else
+                rootKeyc.Close()
             End If
         Catch ex As Exception
 
@@ -518,6 +521,7 @@ theend:
         ' DeleteValue call throws.
         Dim Dkey As Object = RRoot.OpenSubKey(DPath, True)
         Dkey.DeleteValue(wlist.Items(SelectIndex).SubItems(0).Text)
+        Dkey.Close()
     End Sub
 
     Public Sub RemoveEnabled(ByVal wlist As ListView, ByVal SeleNdx As Integer)
