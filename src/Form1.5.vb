@@ -11,7 +11,6 @@ Partial Public Class Form1
     Public ProcSelIndex As Integer
     Private Declare Function ExtractIcon Lib "shell32.dll" (ByVal hIcon As IntPtr, ByVal lpszExeFileName As String, ByVal nIconIndex As Integer) As IntPtr
     Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
-    Private xxc As Object
     Private LWL As ListViewItem
     Private b As ListviewItemSorterClass
 
@@ -83,7 +82,6 @@ Partial Public Class Form1
                 processImg.Images.Add(theicon)
                 ' The icon just added is the last image.
                 LWL.ImageIndex = processImg.Images.Count - 1
-                xxc = xxc + 1
                 ' The list keeps its own copy, so each handle is freed once it is added.
                 DestroyIcon(Me.myicon)
                 myicon = IntPtr.Zero

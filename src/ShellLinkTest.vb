@@ -551,7 +551,6 @@ Registry:
                     If FileName = "" Then
                         Exit Sub
                     End If
-                    Dim Scurrentuser As String = Environment.UserName
                     ' The last four characters are dropped as the extension, so "app.exe" becomes
                     ' "app". FileName must be at least four characters long.
                     Dim ScurrentPath As Object = FileName.Substring(0, Len(FileName) - 4)
