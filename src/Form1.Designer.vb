@@ -1311,9 +1311,10 @@ Partial Class Form1
     ' Controls that InitializeComponent creates. imlSmall, NotifyIcon1, startList, ListView1,
     ' ListView3, ListView4, Timer1, ToolStripStatusLabel1, PictureBox5, PictureBox6,
     ' ToolStripButton32 and ToolStripButton33 are declared in Form1.vb; imlLargeListView,
-    ' ListView2 and ListView5 in Form1.4.vb; ContextMenuStrip3 and ListView6 in Form1.5.vb;
-    ' DeleteToolStripMenuItem1, TextBox10, PictureBox3 and PictureBox4 in Form1.6.vb;
-    ' ContextMenuStrip1 and Button2 in Form1.8.vb.
+    ' ListView2 and ListView5 in Form1.Monitoring.vb; ContextMenuStrip3 and ListView6 in
+    ' Form1.ProcessesAndServices.vb; DeleteToolStripMenuItem1, TextBox10, PictureBox3 and
+    ' PictureBox4 in Form1.MenusAndToolbars.vb; ContextMenuStrip1 and Button2 in
+    ' Form1.SearchResultsAndSavedList.vb.
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
     Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
     Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
