@@ -68,13 +68,12 @@ Partial Public Class Form1
     Public Sub CompareStartMenu()
         'declare all veriables
         Dim CountWhom As Integer
-        Dim tmp As String
+        Dim FoundEntry As String
         Dim loopcount As Integer
         Dim icon1 As Icon
         Dim RegistryArray As New ArrayList
         Dim RegistryArray2 As New ArrayList
         Dim compareitem As Integer
-        Dim tmp2 As String
         '====================================
         'Set to zero
         CountWhom = 0
@@ -94,31 +93,31 @@ Partial Public Class Form1
         For compareitem = 0 To ListView4.Items.Count - 1
             RegistryArray2.Add(ListView4.Items(compareitem).SubItems(3).Text & "^" & ListView4.Items(compareitem).SubItems(2).Text & "^" & ListView4.Items(compareitem).SubItems(1).Text & "^" & ListView4.Items(compareitem).SubItems(0).Text)
         Next
-        For Each tmp In CompareArrays(RegistryArray, RegistryArray2)
+        For Each FoundEntry In CompareArrays(RegistryArray, RegistryArray2)
             ' Starts as the Windows logo and is replaced only when ExtractAssociatedIcon succeeds.
             icon1 = SystemIcons.WinLogo
-            ' tmp1, tmp6 and tmp8 are read after StartUpLocationOnly(tmp), so that call must
-            ' stay ahead of the Auto Block test and the lines that use them.
-            StartUpLocationOnly(tmp)
+            ' EntryRoot, EntryFileName and EntryProgram are read after StartUpLocationOnly(FoundEntry),
+            ' so that call must stay ahead of the Auto Block test and the lines that use them.
+            StartUpLocationOnly(FoundEntry)
             '====================================
             'Check the startupcentral file
             For loopcount = 0 To ListBox1.Items.Count - 1
-                If InStr(ListBox1.Items(loopcount), tmp6) Then
+                If InStr(ListBox1.Items(loopcount), EntryFileName) Then
                     MonitorWin.RegBlock = False
-                    FileChanged = tmp1
+                    FileChanged = EntryRoot
 
-                    MonitorWin.Label2.Text = GetFileVersion(tmp8) + vbCr + vbCr + "Has attempted to attach itself to Windows startup"
+                    MonitorWin.Label2.Text = GetFileVersion(EntryProgram) + vbCr + vbCr + "Has attempted to attach itself to Windows startup"
 
-                    MonitorWin.FileGoogle = FileOnly(tmp8)
+                    MonitorWin.FileGoogle = FileOnly(EntryProgram)
 
                     Try
                         ' ExtractAssociatedIcon throws when the target is empty or missing. The
                         ' block goes ahead without a new icon.
-                        icon1 = System.Drawing.Icon.ExtractAssociatedIcon(tmp8)
+                        icon1 = System.Drawing.Icon.ExtractAssociatedIcon(EntryProgram)
                         ' The list is cleared first so the icon just added is at index 0, which is
                         ' the index ProgIcon reads next.
                         imlLargeListView.Images.Clear()
-                        imlLargeListView.Images.Add(tmp8, icon1)
+                        imlLargeListView.Images.Add(EntryProgram, icon1)
                         MonitorWin.ProgIcon.Image = imlLargeListView.Images.Item(0)
                         MonitorWin.ProgIcon.Visible = True
                     Catch ex As Exception
@@ -131,15 +130,15 @@ Partial Public Class Form1
             Next
             MonitorWin.RegBlock = False
             'unknow file attempting to create registry item - block and show balloon
-            FileChanged = tmp1
-            MonitorWin.Label2.Text = GetFileVersion(tmp8) + vbCr + vbCr + "Has attempted to attach itself to Windows startup"
+            FileChanged = EntryRoot
+            MonitorWin.Label2.Text = GetFileVersion(EntryProgram) + vbCr + vbCr + "Has attempted to attach itself to Windows startup"
 
-            MonitorWin.FileGoogle = FileOnly(tmp8)
+            MonitorWin.FileGoogle = FileOnly(EntryProgram)
 
             Try
-                icon1 = System.Drawing.Icon.ExtractAssociatedIcon(tmp8)
+                icon1 = System.Drawing.Icon.ExtractAssociatedIcon(EntryProgram)
                 imlLargeListView.Images.Clear()
-                imlLargeListView.Images.Add(tmp8, icon1)
+                imlLargeListView.Images.Add(EntryProgram, icon1)
                 MonitorWin.ProgIcon.Image = imlLargeListView.Images.Item(0)
                 MonitorWin.ProgIcon.Visible = True
             Catch ex As Exception
@@ -342,7 +341,7 @@ TimerRestart:
     Public Sub CompareReg()
         'declare all veriables
         Dim CountWhom As Integer
-        Dim tmp As String
+        Dim FoundEntry As String
         Dim loopcount As Integer
         Dim icon1 As Icon
         Dim RegistryArray As New ArrayList
@@ -367,27 +366,27 @@ TimerRestart:
         For compareitem = 0 To ListView2.Items.Count - 1
             RegistryArray2.Add(ListView2.Items(compareitem).SubItems(3).Text & ";" & ListView2.Items(compareitem).SubItems(2).Text & ";" & Stripper(ListView2.Items(compareitem).SubItems(1).Text) & ";" & ListView2.Items(compareitem).SubItems(0).Text)
         Next
-        For Each tmp In CompareArrays(RegistryArray, RegistryArray2)
+        For Each FoundEntry In CompareArrays(RegistryArray, RegistryArray2)
             icon1 = SystemIcons.WinLogo
-            ' tmp6 and tmp8 are read after RegLocationOnly(tmp), so that call must stay ahead of
-            ' the Auto Block test and the lines that use them.
-            RegLocationOnly(tmp)
+            ' EntryFileName and EntryProgram are read after RegLocationOnly(FoundEntry), so that call
+            ' must stay ahead of the Auto Block test and the lines that use them.
+            RegLocationOnly(FoundEntry)
             '====================================
             'Check the startupcentral file
             For loopcount = 0 To ListBox1.Items.Count - 1
-                If InStr(ListBox1.Items(loopcount), tmp6) Then
+                If InStr(ListBox1.Items(loopcount), EntryFileName) Then
                     ' RegBlock is True on the registry path and False in CompareStartMenu, marking
                     ' which kind of location raised the alert.
                     MonitorWin.RegBlock = True
-                    MonitorWin.FileGoogle = tmp6
-                    MonitorWin.Label2.Text = GetFileVersion(Stripper(tmp8)) + vbCr + vbCr + "Has attempted to attach itself to Windows startup"
+                    MonitorWin.FileGoogle = EntryFileName
+                    MonitorWin.Label2.Text = GetFileVersion(Stripper(EntryProgram)) + vbCr + vbCr + "Has attempted to attach itself to Windows startup"
 
                     Try
                         ' ExtractAssociatedIcon throws when the stripped command is not an
                         ' existing file. The alert then goes ahead without a new icon.
-                        icon1 = System.Drawing.Icon.ExtractAssociatedIcon(Stripper(tmp8))
+                        icon1 = System.Drawing.Icon.ExtractAssociatedIcon(Stripper(EntryProgram))
                         imlLargeListView.Images.Clear()
-                        imlLargeListView.Images.Add(tmp6, icon1)
+                        imlLargeListView.Images.Add(EntryFileName, icon1)
                         MonitorWin.ProgIcon.Image = imlLargeListView.Images.Item(0)
                         MonitorWin.ProgIcon.Visible = True
                     Catch ex As Exception
@@ -399,13 +398,13 @@ TimerRestart:
             Next
             MonitorWin.RegBlock = True
             'unknow file attempting to create registry item - block and show balloon
-            MonitorWin.FileGoogle = tmp6
+            MonitorWin.FileGoogle = EntryFileName
 
-            MonitorWin.Label2.Text = GetFileVersion(Stripper(tmp8)) + vbCr + vbCr + "Has attempted to attach itself to Windows startup"
+            MonitorWin.Label2.Text = GetFileVersion(Stripper(EntryProgram)) + vbCr + vbCr + "Has attempted to attach itself to Windows startup"
             Try
-                icon1 = System.Drawing.Icon.ExtractAssociatedIcon(Stripper(tmp8))
+                icon1 = System.Drawing.Icon.ExtractAssociatedIcon(Stripper(EntryProgram))
                 imlLargeListView.Images.Clear()
-                imlLargeListView.Images.Add(tmp6, icon1)
+                imlLargeListView.Images.Add(EntryFileName, icon1)
                 MonitorWin.ProgIcon.Image = imlLargeListView.Images.Item(0)
                 MonitorWin.ProgIcon.Visible = True
             Catch ex As Exception

@@ -7,19 +7,19 @@ Module ModGen
     Public StringValueEditReturn As String
     Public DWORDValueEditReturn As Integer
     ''' <summary>
-    ''' RegLocationOnly and StartUpLocationOnly return their results only through tmp to tmp9, so
-    ''' each call overwrites the previous results.
+    ''' RegLocationOnly and StartUpLocationOnly return their results only through the fields below,
+    ''' so each call overwrites the previous results.
     ''' </summary>
-    Public tmp As String
-    Public tmp1 As Object
-    Public tmp2 As Object
-    Public tmp3 As Object
-    Public tmp4 As Object
-    Public tmp5 As Object
-    Public tmp6 As Object
-    Public tmp7 As Object
-    Public tmp8 As Object
-    Public tmp9 As Object
+    Public FirstSeparator As String
+    Public EntryRoot As Object
+    Public SecondSeparator As Object
+    Public EntryKey As Object
+    Public AfterRoot As Object
+    Public AfterKey As Object
+    Public EntryFileName As Object
+    Public ThirdSeparator As Object
+    Public EntryProgram As Object
+    Public EntryName As Object
     Public Function ShowMissingElementErrorAndRemove(ByVal mElementName As String, ByVal IsKeyMissing As Boolean) As Boolean
         Dim DataString As String
         If IsKeyMissing Then
@@ -110,30 +110,30 @@ Module ModGen
 
         ' The first two fields are cut outside the Try, so a string with fewer than two ';' makes
         ' Remove throw to the caller.
-        tmp = InStr(filepath, ";")
-        tmp1 = filepath.Remove(tmp - 1, Len(filepath) - tmp + 1)
-        tmp4 = filepath.Remove(0, Len(tmp1) + 1)
-        tmp2 = InStr(tmp4, ";")
-        tmp3 = tmp4.Remove(tmp2 - 1, (Len(tmp4) - tmp2) + 1)
-        tmp5 = tmp4.remove(0, Len(tmp3) + 1)
-        tmp7 = InStr(tmp5, ";")
+        FirstSeparator = InStr(filepath, ";")
+        EntryRoot = filepath.Remove(FirstSeparator - 1, Len(filepath) - FirstSeparator + 1)
+        AfterRoot = filepath.Remove(0, Len(EntryRoot) + 1)
+        SecondSeparator = InStr(AfterRoot, ";")
+        EntryKey = AfterRoot.Remove(SecondSeparator - 1, (Len(AfterRoot) - SecondSeparator) + 1)
+        AfterKey = AfterRoot.remove(0, Len(EntryKey) + 1)
+        ThirdSeparator = InStr(AfterKey, ";")
         Try
 
-            ' With no third ';', tmp7 is 0 and Remove throws, so the Catch sets "Unknown.exe". A
-            ' field without ".exe" makes JustTheExe return Nothing, which also ends as
-            ' "Unknown.exe".
-            tmp8 = JustTheExe(tmp5.remove(tmp7 - 1, ((Len(tmp5) - tmp7) + 1)))
+            ' With no third ';', ThirdSeparator is 0 and Remove throws, so the Catch sets
+            ' "Unknown.exe". A field without ".exe" makes JustTheExe return Nothing, which also ends
+            ' as "Unknown.exe".
+            EntryProgram = JustTheExe(AfterKey.remove(ThirdSeparator - 1, ((Len(AfterKey) - ThirdSeparator) + 1)))
 
-            If InStr(LCase(tmp8), ".exe") < 1 Then
-                tmp8 = "Unknown.exe"
+            If InStr(LCase(EntryProgram), ".exe") < 1 Then
+                EntryProgram = "Unknown.exe"
             End If
         Catch ex As Exception
-            tmp8 = "Unknown.exe"
+            EntryProgram = "Unknown.exe"
         End Try
-        ' Everything after the third ';'. For "A;B;C:\p\x.exe /s;D", tmp5 is "C:\p\x.exe /s;D",
-        ' tmp8 is "C:\p\x.exe" and tmp9 is "D".
-        tmp9 = tmp5.remove(0, tmp7)
-        tmp6 = FileOnly(tmp8)
+        ' Everything after the third ';'. For "A;B;C:\p\x.exe /s;D", AfterKey is
+        ' "C:\p\x.exe /s;D", EntryProgram is "C:\p\x.exe" and EntryName is "D".
+        EntryName = AfterKey.remove(0, ThirdSeparator)
+        EntryFileName = FileOnly(EntryProgram)
 
     End Sub
     Public Sub StartUpLocationOnly(ByVal filepath As String)
@@ -141,16 +141,16 @@ Module ModGen
 
         ' This is the same split as RegLocationOnly, but on '^'. There is no Try and no ".exe"
         ' trimming, so a missing '^' always throws.
-        tmp = InStr(filepath, "^")
-        tmp1 = filepath.Remove(tmp - 1, Len(filepath) - tmp + 1)
-        tmp4 = filepath.Remove(0, Len(tmp1) + 1)
-        tmp2 = InStr(tmp4, "^")
-        tmp3 = tmp4.Remove(tmp2 - 1, (Len(tmp4) - tmp2) + 1)
-        tmp5 = tmp4.remove(0, Len(tmp3) + 1)
-        tmp7 = InStr(tmp5, "^")
-        tmp8 = tmp5.remove(tmp7 - 1, ((Len(tmp5) - tmp7) + 1))
-        tmp9 = tmp5.remove(0, Len(tmp8) + 1)
-        tmp6 = FileOnly(tmp8)
+        FirstSeparator = InStr(filepath, "^")
+        EntryRoot = filepath.Remove(FirstSeparator - 1, Len(filepath) - FirstSeparator + 1)
+        AfterRoot = filepath.Remove(0, Len(EntryRoot) + 1)
+        SecondSeparator = InStr(AfterRoot, "^")
+        EntryKey = AfterRoot.Remove(SecondSeparator - 1, (Len(AfterRoot) - SecondSeparator) + 1)
+        AfterKey = AfterRoot.remove(0, Len(EntryKey) + 1)
+        ThirdSeparator = InStr(AfterKey, "^")
+        EntryProgram = AfterKey.remove(ThirdSeparator - 1, ((Len(AfterKey) - ThirdSeparator) + 1))
+        EntryName = AfterKey.remove(0, Len(EntryProgram) + 1)
+        EntryFileName = FileOnly(EntryProgram)
 
     End Sub
     Public Function SplitItUp(ByVal filepath As String) As String

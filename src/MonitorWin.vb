@@ -2,7 +2,7 @@ Imports Microsoft.Win32
 
 ''' <summary>
 ''' The alert shown while monitoring when a program adds itself to Windows startup. Form1 fills
-''' RegBlock, Label2, FileGoogle and ProgIcon and leaves the entry itself in ModGen's tmp fields
+''' RegBlock, Label2, FileGoogle and ProgIcon and leaves the entry itself in ModGen's Entry fields
 ''' (RegLocationOnly or StartUpLocationOnly), then calls Show to ask the user or BlockIt to block
 ''' without asking.
 ''' </summary>
@@ -12,8 +12,8 @@ Public Class MonitorWin
     ' File name of the program, used for Google and as the Auto Block filter name.
     Public FileGoogle As String
 
-    ' The entry this window is asking about, taken from the tmp fields when it is shown. A later
-    ' alert or auto block overwrites the tmp fields, so the buttons use these copies.
+    ' The entry this window is asking about, taken from the Entry fields when it is shown. A later
+    ' alert or auto block overwrites the Entry fields, so the buttons use these copies.
     Private ShownRegBlock As Boolean
     Private ShownRoot As String
     Private ShownKey As String
@@ -24,47 +24,47 @@ Public Class MonitorWin
 
     ''' <summary>
     ''' Form1 calls Show for every alert, also while the window is already open, so the entry is
-    ''' taken from the tmp fields here each time and matches what the window shows.
+    ''' taken from the Entry fields here each time and matches what the window shows.
     ''' </summary>
     Public Shadows Sub Show()
         ShownRegBlock = RegBlock
         If RegBlock = True Then
-            ' After RegLocationOnly: tmp1 root label, tmp3 subkey, tmp8 program, tmp5 command;value
-            ' name.
-            ShownRoot = CStr(tmp1)
-            ShownKey = CStr(tmp3)
+            ' After RegLocationOnly: EntryRoot is the root label, EntryKey the subkey, EntryProgram
+            ' the program and AfterKey "command;value name".
+            ShownRoot = CStr(EntryRoot)
+            ShownKey = CStr(EntryKey)
             ShownValue = ValueNameOf()
             ShownShortcut = ""
         Else
-            ' After StartUpLocationOnly: tmp1 is the shortcut's full path.
+            ' After StartUpLocationOnly: EntryRoot is the shortcut's full path.
             ShownRoot = ""
             ShownKey = ""
             ShownValue = ""
-            ShownShortcut = CStr(tmp1)
+            ShownShortcut = CStr(EntryRoot)
         End If
-        ShownProgram = CStr(tmp8)
+        ShownProgram = CStr(EntryProgram)
         ShownName = FileGoogle
         MyBase.Show()
     End Sub
 
     ''' <summary>
-    ''' Blocks the entry in the tmp fields without asking. Form1 calls this for an entry that
+    ''' Blocks the entry in the Entry fields without asking. Form1 calls this for an entry that
     ''' matches an enabled Auto Block filter, so nothing is shown and no message box waits for
     ''' the user.
     ''' </summary>
     Public Sub BlockIt()
         If RegBlock = True Then
-            RemoveEntry(True, CStr(tmp1), CStr(tmp3), ValueNameOf(), "", False)
+            RemoveEntry(True, CStr(EntryRoot), CStr(EntryKey), ValueNameOf(), "", False)
         Else
-            RemoveEntry(False, "", "", "", CStr(tmp1), False)
+            RemoveEntry(False, "", "", "", CStr(EntryRoot), False)
         End If
     End Sub
 
     ''' <summary>
-    ''' The value name from the last RegLocationOnly: the last field of tmp5 (command;value name).
+    ''' The value name from the last RegLocationOnly: the last field of AfterKey (command;value name).
     ''' </summary>
     Private Function ValueNameOf() As String
-        Return Mid(CStr(tmp5), InStrRev(CStr(tmp5), ";") + 1)
+        Return Mid(CStr(AfterKey), InStrRev(CStr(AfterKey), ";") + 1)
     End Function
 
     ''' <summary>

@@ -251,23 +251,23 @@ Public Module RuleTests
 
     Public Sub TestRegLocationOnlyAndStartUpLocationOnly()
         ModGen.RegLocationOnly("HKEY_CURRENT_USER\;" & RunKey & ";C:\p\x.exe;App")
-        Same("HKEY_CURRENT_USER\", ModGen.tmp1)
-        Same(RunKey, ModGen.tmp3)
-        Same("C:\p\x.exe", ModGen.tmp8)
-        Same("App", ModGen.tmp9)
-        Same("x.exe", ModGen.tmp6)
+        Same("HKEY_CURRENT_USER\", ModGen.EntryRoot)
+        Same(RunKey, ModGen.EntryKey)
+        Same("C:\p\x.exe", ModGen.EntryProgram)
+        Same("App", ModGen.EntryName)
+        Same("x.exe", ModGen.EntryFileName)
         ' A quoted command with arguments: the value name is still the last field.
         ModGen.RegLocationOnly("A;B;""C:\p q\x.exe"" /s;App")
-        Same("C:\p q\x.exe", ModGen.tmp8)
-        Same("App", ModGen.tmp9)
+        Same("C:\p q\x.exe", ModGen.EntryProgram)
+        Same("App", ModGen.EntryName)
         ' No .exe in the command: Unknown.exe.
         ModGen.RegLocationOnly("A;B;C:\p\run.bat;App")
-        Same("Unknown.exe", ModGen.tmp8)
-        Same("Unknown.exe", ModGen.tmp6)
+        Same("Unknown.exe", ModGen.EntryProgram)
+        Same("Unknown.exe", ModGen.EntryFileName)
         ' An upper-case .EXE is the program all the same.
         ModGen.RegLocationOnly("A;B;C:\P\UP.EXE /s;App")
-        Same("C:\P\UP.EXE", ModGen.tmp8)
-        Same("UP.EXE", ModGen.tmp6)
+        Same("C:\P\UP.EXE", ModGen.EntryProgram)
+        Same("UP.EXE", ModGen.EntryFileName)
         Dim Threw As Boolean = False
         Try
             ModGen.RegLocationOnly("A;B")
@@ -276,11 +276,11 @@ Public Module RuleTests
         End Try
         Check(Threw, "fewer than two ';' throws")
         ModGen.StartUpLocationOnly("C:\S\x.lnk^AllUsers^C:\p\x.exe^x.lnk")
-        Same("C:\S\x.lnk", ModGen.tmp1)
-        Same("AllUsers", ModGen.tmp3)
-        Same("C:\p\x.exe", ModGen.tmp8)
-        Same("x.lnk", ModGen.tmp9)
-        Same("x.exe", ModGen.tmp6)
+        Same("C:\S\x.lnk", ModGen.EntryRoot)
+        Same("AllUsers", ModGen.EntryKey)
+        Same("C:\p\x.exe", ModGen.EntryProgram)
+        Same("x.lnk", ModGen.EntryName)
+        Same("x.exe", ModGen.EntryFileName)
         Threw = False
         Try
             ModGen.StartUpLocationOnly("C:\S\x.lnk;AllUsers")
@@ -616,9 +616,9 @@ Public Module RuleTests
         Check(Dialogs.Seen.Count = 0, "no message")
     End Sub
 
-    ' ---------------------------------------------------------------- issue 7, mended
+    ' ---------------------------------------------------------------- Monitoring
 
-    Public Sub TestMonitoringSlipsMended()
+    Public Sub TestMonitoringAutoBlockPlacesAndStop()
         HideAlert()
         AutoBlock("listed.exe", "1")
         Defender.RefreshAll()
