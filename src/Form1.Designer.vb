@@ -85,12 +85,12 @@ Partial Class Form1
         Me.ListW = New System.Windows.Forms.ListView
         Me.ContextMenuStrip4 = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.SetPriorityToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.IdleToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.BelowNormalToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.NormalToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.LowToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.ToolStripMenuItem3 = New System.Windows.Forms.ToolStripMenuItem
-        Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem
-        Me.ToolStripMenuItem4 = New System.Windows.Forms.ToolStripMenuItem
+        Me.AboveNormalToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.HighToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.RealTimeToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.processImg = New System.Windows.Forms.ImageList(Me.components)
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
         Me.Label7 = New System.Windows.Forms.Label
@@ -660,46 +660,46 @@ Partial Class Form1
         '
         'SetPriorityToolStripMenuItem
         '
-        Me.SetPriorityToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NormalToolStripMenuItem, Me.LowToolStripMenuItem, Me.ToolStripMenuItem3, Me.ToolStripMenuItem2, Me.ToolStripMenuItem4, Me.HighToolStripMenuItem})
+        Me.SetPriorityToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.IdleToolStripMenuItem, Me.BelowNormalToolStripMenuItem, Me.NormalToolStripMenuItem, Me.AboveNormalToolStripMenuItem, Me.HighToolStripMenuItem, Me.RealTimeToolStripMenuItem})
         Me.SetPriorityToolStripMenuItem.Name = "SetPriorityToolStripMenuItem"
         Me.SetPriorityToolStripMenuItem.Size = New System.Drawing.Size(137, 22)
         Me.SetPriorityToolStripMenuItem.Text = "Set Priority"
+        '
+        'IdleToolStripMenuItem
+        '
+        Me.IdleToolStripMenuItem.Name = "IdleToolStripMenuItem"
+        Me.IdleToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
+        Me.IdleToolStripMenuItem.Text = "Idle"
+        '
+        'BelowNormalToolStripMenuItem
+        '
+        Me.BelowNormalToolStripMenuItem.Name = "BelowNormalToolStripMenuItem"
+        Me.BelowNormalToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
+        Me.BelowNormalToolStripMenuItem.Text = "Below Normal"
         '
         'NormalToolStripMenuItem
         '
         Me.NormalToolStripMenuItem.Name = "NormalToolStripMenuItem"
         Me.NormalToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
-        Me.NormalToolStripMenuItem.Text = "Idle"
+        Me.NormalToolStripMenuItem.Text = "Normal"
         '
-        'LowToolStripMenuItem
+        'AboveNormalToolStripMenuItem
         '
-        Me.LowToolStripMenuItem.Name = "LowToolStripMenuItem"
-        Me.LowToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
-        Me.LowToolStripMenuItem.Text = "Below Normal"
-        '
-        'ToolStripMenuItem3
-        '
-        Me.ToolStripMenuItem3.Name = "ToolStripMenuItem3"
-        Me.ToolStripMenuItem3.Size = New System.Drawing.Size(152, 22)
-        Me.ToolStripMenuItem3.Text = "Normal"
-        '
-        'ToolStripMenuItem2
-        '
-        Me.ToolStripMenuItem2.Name = "ToolStripMenuItem2"
-        Me.ToolStripMenuItem2.Size = New System.Drawing.Size(152, 22)
-        Me.ToolStripMenuItem2.Text = "Above Normal"
-        '
-        'ToolStripMenuItem4
-        '
-        Me.ToolStripMenuItem4.Name = "ToolStripMenuItem4"
-        Me.ToolStripMenuItem4.Size = New System.Drawing.Size(152, 22)
-        Me.ToolStripMenuItem4.Text = "High"
+        Me.AboveNormalToolStripMenuItem.Name = "AboveNormalToolStripMenuItem"
+        Me.AboveNormalToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
+        Me.AboveNormalToolStripMenuItem.Text = "Above Normal"
         '
         'HighToolStripMenuItem
         '
         Me.HighToolStripMenuItem.Name = "HighToolStripMenuItem"
         Me.HighToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
-        Me.HighToolStripMenuItem.Text = "Real Time"
+        Me.HighToolStripMenuItem.Text = "High"
+        '
+        'RealTimeToolStripMenuItem
+        '
+        Me.RealTimeToolStripMenuItem.Name = "RealTimeToolStripMenuItem"
+        Me.RealTimeToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
+        Me.RealTimeToolStripMenuItem.Text = "Real Time"
         '
         'processImg
         '
@@ -1364,12 +1364,12 @@ Partial Class Form1
     Friend WithEvents ListW As System.Windows.Forms.ListView
     Friend WithEvents ContextMenuStrip4 As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents SetPriorityToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents IdleToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BelowNormalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents NormalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents LowToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboveNormalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents HighToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RealTimeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents processImg As System.Windows.Forms.ImageList
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents Label7 As System.Windows.Forms.Label

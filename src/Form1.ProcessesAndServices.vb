@@ -437,52 +437,44 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    ''' <summary>
-    ''' &amp;H4000 is BelowNormal in ProcessPriorityClass.
-    ''' </summary>
-    Private Sub LowToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LowToolStripMenuItem.Click
-        proisetter(&H4000)
+    Private Sub BelowNormalToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BelowNormalToolStripMenuItem.Click
+        SetPriority(ProcessPriorityClass.BelowNormal)
 
-    End Sub
-
-    Private Sub ToolStripMenuItem3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem3.Click
-
-        ' &H20 is Normal in ProcessPriorityClass.
-        proisetter(&H20)
-
-    End Sub
-
-    Private Sub ToolStripMenuItem2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
-
-        ' &H8000 is AboveNormal in ProcessPriorityClass.
-        proisetter(&H8000)
     End Sub
 
     Private Sub NormalToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles NormalToolStripMenuItem.Click
-        ' &H40 is Idle in ProcessPriorityClass.
-        proisetter(&H40)
+
+        SetPriority(ProcessPriorityClass.Normal)
 
     End Sub
 
-    Private Sub ToolStripMenuItem4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem4.Click
-        ' &H80 is High in ProcessPriorityClass.
-        proisetter(&H80)
+    Private Sub AboveNormalToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboveNormalToolStripMenuItem.Click
+
+        SetPriority(ProcessPriorityClass.AboveNormal)
+    End Sub
+
+    Private Sub IdleToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles IdleToolStripMenuItem.Click
+        SetPriority(ProcessPriorityClass.Idle)
 
     End Sub
 
     Private Sub HighToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HighToolStripMenuItem.Click
-        ' &H100 is RealTime in ProcessPriorityClass.
-        proisetter(&H100)
+        SetPriority(ProcessPriorityClass.High)
 
     End Sub
 
-    Private Sub proisetter(ByVal ProClass As Integer)
+    Private Sub RealTimeToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles RealTimeToolStripMenuItem.Click
+        SetPriority(ProcessPriorityClass.RealTime)
+
+    End Sub
+
+    Private Sub SetPriority(ByVal ProClass As ProcessPriorityClass)
 
         Dim proc As Process
         Try
             proc = Process.GetProcessById(ListW.Items(ProcSelIndex).SubItems(4).Text)
-            ' The Integer is converted to ProcessPriorityClass. If the process has exited or can't
-            ' be opened, the exception is caught and a message is shown.
+            ' If the process has exited or can't be opened, the exception is caught and a message
+            ' is shown.
             proc.PriorityClass = ProClass
 
         Catch ex As Exception

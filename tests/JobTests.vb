@@ -519,7 +519,7 @@ Public Module JobTests
             Dim Item As ListViewItem = SelectProcess(p.Id)
             Same(6, Defender.ListW.Columns.Count)
             Same("sleep", Item.Text)
-            Defender.LowToolStripMenuItem.PerformClick()
+            Defender.BelowNormalToolStripMenuItem.PerformClick()
             p.Refresh()
             Same(ProcessPriorityClass.BelowNormal, p.PriorityClass)
             Same("BelowNormal", SelectProcess(p.Id).SubItems(3).Text)
