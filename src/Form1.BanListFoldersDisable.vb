@@ -322,7 +322,6 @@ Partial Public Class Form1
         imlFolders.Images.Clear()
         MyView.SmallImageList = imlFolders
         Cnt = 0
-        Dim nOdx As Integer
         For Each SelectedItem As ListViewItem In MyView.Items
             If File.Exists(ModGen.Stripper(SelectedItem.SubItems.Item(1).Text)) Then
                 ' SHGFI_ICON Or SHGFI_SMALLICON (&H101) asks for a small icon handle in SFI.hIcon.
@@ -333,21 +332,19 @@ Partial Public Class Form1
                 DestroyIcon(SFI.hIcon)
                 ' One image is added per item in list order, so each item's ImageIndex equals its
                 ' position in imlFolders.
-                nOdx = Cnt
-                SelectedItem.ImageIndex = nOdx
+                SelectedItem.ImageIndex = Cnt
                 Cnt += 1
             Else
                 ' A target that is not found gets an icon from shell32.dll in the Windows folder,
                 ' which keeps one image per item.
                 sysFileWin = GetOsDir(Environment.SystemDirectory, sysFileDrive)
                 'shell32
-                Res = SHGetFileInfo(CStr(sysFileWin + "system32\shell32.dll"), 0, SFI, Marshal.SizeOf(SFI), SHGFI_ICON Or SHGFI_SMALLICON)
+                Res = SHGetFileInfo(sysFileWin + "system32\shell32.dll", 0, SFI, Marshal.SizeOf(SFI), SHGFI_ICON Or SHGFI_SMALLICON)
                 IconObj = Icon.FromHandle(SFI.hIcon)
                 imlFolders.Images.Add(IconObj)
                 ' The list keeps its own copy, so the shell's handle is freed.
                 DestroyIcon(SFI.hIcon)
-                nOdx = Cnt
-                SelectedItem.ImageIndex = nOdx
+                SelectedItem.ImageIndex = Cnt
                 Cnt += 1
             End If
         Next

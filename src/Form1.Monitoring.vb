@@ -174,7 +174,7 @@ TimerRestart:
         Dim theSubValueNames() As String
         Dim Cou As Integer
         If Not key Is Nothing Then
-            theSubValueNames = CType(key.GetValueNames(), String())
+            theSubValueNames = key.GetValueNames()
             key.Close()
             Cou = 0
             ' Cou is 0 here, so this is the upper bound of the first dimension. With no values it
@@ -192,7 +192,7 @@ TimerRestart:
         ModReg.GetRootKeyAndPath("My Computer\HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\RunOnce\", RootKey, strPath)
         key = RootKey.OpenSubKey(strPath, True)
         If Not key Is Nothing Then
-            theSubValueNames = CType(key.GetValueNames(), String())
+            theSubValueNames = key.GetValueNames()
             key.Close()
             Cou = 0
             For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
@@ -209,7 +209,7 @@ TimerRestart:
         ModReg.GetRootKeyAndPath("My Computer\HKEY_USERS\.DEFAULT\Software\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
         key = RootKey.OpenSubKey(strPath)
         If Not key Is Nothing Then
-            theSubValueNames = CType(key.GetValueNames(), String())
+            theSubValueNames = key.GetValueNames()
             key.Close()
             Cou = 0
             For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
@@ -229,7 +229,7 @@ TimerRestart:
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
             key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
-                theSubValueNames = CType(key.GetValueNames(), String())
+                theSubValueNames = key.GetValueNames()
                 key.Close()
                 Cou = 0
                 For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
@@ -245,7 +245,7 @@ TimerRestart:
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce\", RootKey, strPath)
             key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
-                theSubValueNames = CType(key.GetValueNames(), String())
+                theSubValueNames = key.GetValueNames()
                 key.Close()
                 Cou = 0
                 For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
@@ -263,7 +263,7 @@ TimerRestart:
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnceEx\", RootKey, strPath)
             key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
-                theSubValueNames = CType(key.GetValueNames(), String())
+                theSubValueNames = key.GetValueNames()
                 key.Close()
                 Cou = 0
                 For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
@@ -281,7 +281,7 @@ TimerRestart:
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\RunServices\", RootKey, strPath)
             key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
-                theSubValueNames = CType(key.GetValueNames(), String())
+                theSubValueNames = key.GetValueNames()
                 key.Close()
                 Cou = 0
                 For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
@@ -302,7 +302,7 @@ TimerRestart:
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
             key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
-                theSubValueNames = CType(key.GetValueNames(), String())
+                theSubValueNames = key.GetValueNames()
                 key.Close()
                 Cou = 0
                 For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
@@ -318,7 +318,7 @@ TimerRestart:
             ModReg.GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\RunOnce\", RootKey, strPath)
             key = RootKey.OpenSubKey(strPath)
             If Not key Is Nothing Then
-                theSubValueNames = CType(key.GetValueNames(), String())
+                theSubValueNames = key.GetValueNames()
                 key.Close()
                 Cou = 0
                 For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
@@ -466,7 +466,7 @@ TimerRestart:
         Dim theSubValueNames() As String
         Dim Cou As Integer
         If Not key Is Nothing Then
-            theSubValueNames = CType(key.GetValueNames(), String())
+            theSubValueNames = key.GetValueNames()
             key.Close()
             Cou = 0
             For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
@@ -482,7 +482,7 @@ TimerRestart:
         ModReg.GetRootKeyAndPath("My Computer\HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\RunOnce\", RootKey, strPath)
         key = RootKey.OpenSubKey(strPath, True)
         If Not key Is Nothing Then
-            theSubValueNames = CType(key.GetValueNames(), String())
+            theSubValueNames = key.GetValueNames()
             key.Close()
             Cou = 0
             For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
@@ -499,7 +499,7 @@ TimerRestart:
         ModReg.GetRootKeyAndPath("My Computer\HKEY_USERS\.DEFAULT\Software\Microsoft\Windows\CurrentVersion\Run\", RootKey, strPath)
         key = RootKey.OpenSubKey(strPath)
         If Not key Is Nothing Then
-            theSubValueNames = CType(key.GetValueNames(), String())
+            theSubValueNames = key.GetValueNames()
             key.Close()
             Cou = 0
             For Cou = 0 To theSubValueNames.GetUpperBound(Cou)

@@ -56,9 +56,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' 1 converts to True. Closing the window only hides it, and the process keeps running in
-        ' the tray.
-        e.Cancel = 1
+        ' Closing the window only hides it, and the process keeps running in the tray.
+        e.Cancel = True
         Me.Hide()
     End Sub
 
@@ -66,9 +65,9 @@ Partial Public Class Form1
         ' GetProcessesByName includes this process, so an upper bound above 0 means at least two
         ' processes share the name. For example, two running copies give an upper bound of 1.
         If UBound(Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)) > 0 Then
-            Return 1
+            Return True
         Else
-            Return 0
+            Return False
         End If
     End Function
 
@@ -89,8 +88,7 @@ Partial Public Class Form1
         Else
             Registered = False
         End If
-        ' 0 converts to False.
-        MainfrmShowTaskbar = 0
+        MainfrmShowTaskbar = False
         sysFileWin = GetOsDir(Environment.SystemDirectory, sysFileDrive)
         ToolStripStatusLabel1.Text = "Monitoring startup locations..."
         NotifyIcon1.Text = "Monitoring of startup locations.."
@@ -160,7 +158,7 @@ Partial Public Class Form1
                 ' Only the exact string "1" counts as enabled, and only enabled filter names go
                 ' into ListBox1.
                 If SubCheck1 = "1" Then
-                    lvitem.Checked = 1
+                    lvitem.Checked = True
                     ListBox1.Items.Add(SubName3)
                 Else
                 End If
