@@ -228,19 +228,18 @@ Partial Public Class Form1
             Exit Sub
         End If
         ServicesState("Stop", ListView6.Items(ServSelIndex).SubItems(0).Text)
-        Dim z As Integer = ServSelIndex
         ' Reloaded so the list shows the service's new state after the call.
         LoadServices()
 
     End Sub
-    Private c As ListviewItemSorterClass
+    Private ServiceSorter As ListviewItemSorterClass
     Private Sub ListView6_ColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles ListView6.ColumnClick
 
         ' If it's first time we create the comparer create it.
-        If c Is Nothing Then
+        If ServiceSorter Is Nothing Then
             ' Built once and kept, so the next InvertSortOrder flips the direction of the previous
             ' click instead of starting over.
-            c = New ListviewItemSorterClass()
+            ServiceSorter = New ListviewItemSorterClass()
             ' Cleared so that the first click takes the assignment branch below. Assigning
             ' ListViewItemSorter sorts the list by itself.
             ListView6.ListViewItemSorter = Nothing
@@ -248,20 +247,20 @@ Partial Public Class Form1
 
         ' Prepare listview item sorter
         ' InvariantCulture seems to be good culture for 'iv' as well.
-        c.CultureInfoName = "iv"
-        c.[Column] = e.Column
+        ServiceSorter.CultureInfoName = "iv"
+        ServiceSorter.[Column] = e.Column
         ' Detected on every click because each column can hold a different kind of data.
-        c.ColumnType = c.DetectColumnType(ListView6, e.Column)
+        ServiceSorter.ColumnType = ServiceSorter.DetectColumnType(ListView6, e.Column)
 
         ' NOTE! This is my little experiment to find algorith
         ' that sorts by putting both equals at the end..
-        c.CompareFromLeftToDiff = False
+        ServiceSorter.CompareFromLeftToDiff = False
 
-        c.InvertSortOrder()
+        ServiceSorter.InvertSortOrder()
         ' If this was already set there is no need to set it
         ' but I left this code here just to show what is used.
         If ListView6.ListViewItemSorter Is Nothing Then
-            ListView6.ListViewItemSorter = c
+            ListView6.ListViewItemSorter = ServiceSorter
         Else
             ' The sorter is already attached, so the list has to be re-sorted explicitly with the
             ' new column and order.
@@ -300,7 +299,6 @@ Partial Public Class Form1
             Exit Sub
         End If
         ServicesState("Start", ListView6.Items(ServSelIndex).SubItems(1).Text)
-        Dim z As Integer = ServSelIndex
         LoadServices()
     End Sub
     Private Sub ToolStripButton27_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton27.Click
@@ -308,7 +306,6 @@ Partial Public Class Form1
             Exit Sub
         End If
         ServicesState("Pause", ListView6.Items(ServSelIndex).SubItems(1).Text)
-        Dim z As Integer = ServSelIndex
         LoadServices()
     End Sub
     Private Sub ToolStripButton28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton28.Click
@@ -316,7 +313,6 @@ Partial Public Class Form1
             Exit Sub
         End If
         ServicesState("Resume", ListView6.Items(ServSelIndex).SubItems(1).Text)
-        Dim z As Integer = ServSelIndex
         LoadServices()
     End Sub
     Private Sub ToolStripButton29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton29.Click
@@ -324,7 +320,6 @@ Partial Public Class Form1
             Exit Sub
         End If
         ServicesState("Stop", ListView6.Items(ServSelIndex).SubItems(1).Text)
-        Dim z As Integer = ServSelIndex
         LoadServices()
     End Sub
     Private Sub ToolStripButton25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton25.Click

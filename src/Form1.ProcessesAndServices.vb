@@ -12,7 +12,7 @@ Partial Public Class Form1
     Private Declare Function ExtractIcon Lib "shell32.dll" (ByVal hIcon As IntPtr, ByVal lpszExeFileName As String, ByVal nIconIndex As Integer) As IntPtr
     Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
     Private LWL As ListViewItem
-    Private b As ListviewItemSorterClass
+    Private ProcessSorter As ListviewItemSorterClass
 
     Friend WithEvents ContextMenuStrip3 As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents ListView6 As System.Windows.Forms.ListView
@@ -114,7 +114,6 @@ Partial Public Class Form1
 
 
         ListView6.Visible = True
-        ListView6.Visible = True
         ListView6.Items.Clear()
         ListView6.Columns.Clear()
         ListView6.Columns.Add("Service", 315, HorizontalAlignment.Left)
@@ -180,19 +179,19 @@ Partial Public Class Form1
         ' Assigning ListViewItemSorter sorts at once, so it is set only on the first click; later
         ' clicks call Sort. InvertSortOrder runs on every click, so each click on a column
         ' reverses the previous order.
-        If b Is Nothing Then
-            b = New ListviewItemSorterClass
+        If ProcessSorter Is Nothing Then
+            ProcessSorter = New ListviewItemSorterClass
             ListW.ListViewItemSorter = Nothing
         End If
-        b.CultureInfoName = "iv"
-        b.Column = e.Column
-        b.ColumnType = b.DetectColumnType(ListW, e.Column)
-        b.CompareMethod = CompareMethod.Text
-        b.CompareFromLeftToDiff = False
-        b.InvertSortOrder()
+        ProcessSorter.CultureInfoName = "iv"
+        ProcessSorter.Column = e.Column
+        ProcessSorter.ColumnType = ProcessSorter.DetectColumnType(ListW, e.Column)
+        ProcessSorter.CompareMethod = CompareMethod.Text
+        ProcessSorter.CompareFromLeftToDiff = False
+        ProcessSorter.InvertSortOrder()
 
         If (ListW.ListViewItemSorter Is Nothing) Then
-            ListW.ListViewItemSorter = b
+            ListW.ListViewItemSorter = ProcessSorter
         Else
             ListW.Sort()
         End If
@@ -228,29 +227,28 @@ Partial Public Class Form1
     ''' its display name. True is returned once the call is made on the named service.
     ''' </summary>
     Function ServicesState(ByVal strState As String, ByVal strServiceName As String) As Boolean
-        Const SERVICE_STATE As String = "Win32_Service"
+        Const SERVICE_CLASS As String = "Win32_Service"
         ' This sets the process-wide default path, which ManagementClass instances created only
         ' from a class name also use.
         ManagementPath.DefaultPath = _
                     New ManagementPath(String.Format("\\{0}\root\CIMV2", Environment.MachineName))
-        Dim Bystate As Boolean = True
 
-        Dim scopeIncludeDLL As New ManagementClass(SERVICE_STATE)
-        Dim instanceIncludeDLL As ManagementObject
-        For Each instanceIncludeDLL In scopeIncludeDLL.GetInstances
+        Dim ServiceClass As New ManagementClass(SERVICE_CLASS)
+        Dim ServiceObject As ManagementObject
+        For Each ServiceObject In ServiceClass.GetInstances
 
             Try
 
-                If instanceIncludeDLL.Properties("Name").Value = strServiceName Then
+                If ServiceObject.Properties("Name").Value = strServiceName Then
                     Select Case strState
                         Case "Start"
-                            instanceIncludeDLL.InvokeMethod("StartService", Nothing, Nothing)
+                            ServiceObject.InvokeMethod("StartService", Nothing, Nothing)
                         Case "Stop"
-                            instanceIncludeDLL.InvokeMethod("StopService", Nothing, Nothing)
+                            ServiceObject.InvokeMethod("StopService", Nothing, Nothing)
                         Case "Pause"
-                            instanceIncludeDLL.InvokeMethod("PauseService", Nothing, Nothing)
+                            ServiceObject.InvokeMethod("PauseService", Nothing, Nothing)
                         Case "Resume"
-                            instanceIncludeDLL.InvokeMethod("ResumeService", Nothing, Nothing)
+                            ServiceObject.InvokeMethod("ResumeService", Nothing, Nothing)
 
                     End Select
                     ServicesState = True
@@ -303,10 +301,9 @@ Partial Public Class Form1
                     vntLineParts = Split(strLine, ";")
 
                     .Items.Add(vntLineParts(0))
-                    Dim index As Integer = 1
                     ' Each line needs at least Columns.Count fields, and at least four. A shorter
                     ' line throws, the error message is shown, and no later lines are loaded.
-                    For x = index To .Columns.Count - 1
+                    For x = 1 To .Columns.Count - 1
                         ' The order of these checks matters: a path under HKEY_CURRENT_USER goes
                         ' to group 1 even if it also contains the AutoBlock key.
                         If InStr(vntLineParts(3).ToString, "HKEY_CURRENT_USER\") Then
@@ -522,11 +519,11 @@ Partial Public Class Form1
     Private Sub Button10_Click(ByVal sender As Object, ByVal e As EventArgs)
 
         Dim proc As Integer
-        ' Waiting for net.bat to finish means net.log is complete before listrmproc reads it.
+        ' Waiting for net.bat to finish means net.log is complete before ListConnections reads it.
         proc = Shell("net.bat", AppWinStyle.MinimizedFocus, True)
-        listrmproc()
+        ListConnections()
     End Sub
-    Private Function listrmproc()
+    Private Function ListConnections()
         Dim ary() As String
 
         ListView1.Items.Clear()

@@ -195,7 +195,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub startList_MouseUp1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles startList.MouseUp
+    Private Sub startList_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles startList.MouseUp
         MouseClicked = True
         ' Column 0 of the selected row becomes the search term for the Google button. A blank name
         ' only shows a prompt.
