@@ -117,8 +117,8 @@ Partial Public Class Form1
                 GetFileVersion = FileOnly(FileDisc)
                 Exit Function
             Else
-                Dim Dety As System.Diagnostics.FileVersionInfo = FileVersionInfo.GetVersionInfo(FileDisc)
-                GetFileVersion = Dety.ProductName
+                Dim VersionInfo As System.Diagnostics.FileVersionInfo = FileVersionInfo.GetVersionInfo(FileDisc)
+                GetFileVersion = VersionInfo.ProductName
                 If Trim(GetFileVersion) = "" Then GetFileVersion = FileOnly(FileDisc)
             End If
         Catch ex As Exception
@@ -131,35 +131,35 @@ Partial Public Class Form1
         ' for the Winlogon shell, so startList must have its groups in that order.
         Dim StartupGroup As ListViewGroup = startList.Groups.Item(4)
         Dim lvitem As ListViewItem
-        Dim Subkeyz(256) As Object
+        Dim FilterKeys(256) As Object
         ListBox1.Items.Clear()
         GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Drasara\AutoBlock\", RootKey, strPath)
-        Subkeyz = GetAllKeys(RootKey, strPath)
+        FilterKeys = GetAllKeys(RootKey, strPath)
         ' Any failure ends the loop and keeps the rows added so far.
         Try
             Dim x As Integer
-            For x = 0 To Subkeyz.GetUpperBound(0)
-                Dim Subvalue4 As String
-                Dim SubName3 As String
-                Dim SubCheck1 As String
-                GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Drasara\AutoBlock\" + Subkeyz(x), RootKey, strPath)
-                Subvalue4 = GetSettingString(RootKey, strPath, "PathToFile", False)
-                SubName3 = GetSettingString(RootKey, strPath, "NameToFilter", False)
-                SubCheck1 = GetSettingString(RootKey, strPath, "Enabled", False)
-                lvitem = startList.Items.Add(SubName3)
+            For x = 0 To FilterKeys.GetUpperBound(0)
+                Dim FilterPath As String
+                Dim FilterName As String
+                Dim FilterEnabled As String
+                GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Drasara\AutoBlock\" + FilterKeys(x), RootKey, strPath)
+                FilterPath = GetSettingString(RootKey, strPath, "PathToFile", False)
+                FilterName = GetSettingString(RootKey, strPath, "NameToFilter", False)
+                FilterEnabled = GetSettingString(RootKey, strPath, "Enabled", False)
+                lvitem = startList.Items.Add(FilterName)
                 lvitem.Group = StartupGroup
                 Dim l As New ListViewItem.ListViewSubItem
-                l.Text = Subvalue4
+                l.Text = FilterPath
                 lvitem.SubItems.Add(l)
                 lvitem.SubItems.Add("")
                 ' For auto-block rows, column 2 is empty and column 3 holds the key path. Registry
                 ' rows instead keep the key path in column 2 and the root label in column 3.
-                lvitem.SubItems.Add("SOFTWARE\Drasara\AutoBlock\" + Subkeyz(x))
+                lvitem.SubItems.Add("SOFTWARE\Drasara\AutoBlock\" + FilterKeys(x))
                 ' Only the exact string "1" counts as enabled, and only enabled filter names go
                 ' into ListBox1.
-                If SubCheck1 = "1" Then
+                If FilterEnabled = "1" Then
                     lvitem.Checked = True
-                    ListBox1.Items.Add(SubName3)
+                    ListBox1.Items.Add(FilterName)
                 Else
                 End If
             Next
@@ -244,14 +244,14 @@ Skip2:
         GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\RunServices\", RootKey, strPath)
         Skey = RootKey.OpenSubKey(strPath)
         If Not Skey Is Nothing Then
-            Dim Svalue223() As String
-            Svalue223 = Skey.GetValueNames
+            Dim RunServicesValues() As String
+            RunServicesValues = Skey.GetValueNames
             Skey.Close()
-            For t = 0 To Svalue223.GetUpperBound(0)
-                lvitem = startList.Items.Add(Svalue223(t), t)
+            For t = 0 To RunServicesValues.GetUpperBound(0)
+                lvitem = startList.Items.Add(RunServicesValues(t), t)
                 lvitem.Checked = True
                 l = New ListViewItem.ListViewSubItem
-                l.Text = GetSettingString(RootKey, strPath, Svalue223(t))
+                l.Text = GetSettingString(RootKey, strPath, RunServicesValues(t))
                 lvitem.Group = StartupGroup
                 lvitem.SubItems.Add(l)
                 lvitem.SubItems.Add("SOFTWARE\Microsoft\Windows\CurrentVersion\RunServices")
@@ -264,16 +264,16 @@ skip3:
         GetRootKeyAndPath("My Computer\HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows NT\CurrentVersion\Winlogon\", RootKey, strPath)
         Skey = RootKey.OpenSubKey(strPath)
         If Not Skey Is Nothing Then
-            Dim Svalue123() As String
-            Svalue123 = Skey.GetValueNames
+            Dim WinlogonValues() As String
+            WinlogonValues = Skey.GetValueNames
             Skey.Close()
-            For t = 0 To Svalue123.GetUpperBound(0)
+            For t = 0 To WinlogonValues.GetUpperBound(0)
                 ' Only the Winlogon "shell" value is listed. It is split on spaces, so
                 ' "explorer.exe other.exe" yields two rows.
-                If LCase(Svalue123(t)) = "shell" Then
+                If LCase(WinlogonValues(t)) = "shell" Then
                     Dim StartupGroupa As ListViewGroup = startList.Groups.Item(2)
-                    Dim gg As String = GetSettingString(RootKey, strPath, Svalue123(t))
-                    Dim keyMatch() As String = gg.Split(" ")
+                    Dim ShellValue As String = GetSettingString(RootKey, strPath, WinlogonValues(t))
+                    Dim keyMatch() As String = ShellValue.Split(" ")
                     Dim i As Integer
                     For i = 0 To keyMatch.GetUpperBound(0)
                         If InStr(LCase(keyMatch(i)), "explorer.exe") Then
