@@ -522,12 +522,10 @@ Registry:
             ' the last backslash. Example: "C:\Tools\app.exe" gives 9, so the folder is
             ' "C:\Tools\" and FileName is "app.exe". With no backslash it gives 0 and FileName is
             ' the whole text.
-            Dim ExploitTest As Object = InStrRev(txtTarget.Text, "\")
-            Dim ExploitTeststr As Object = txtTarget.Text.Substring(0, ExploitTest)
-            Dim ExploitTesto As Object = ExploitTeststr
+            Dim folderLength As Integer = InStrRev(txtTarget.Text, "\")
 
 
-            FileName = txtTarget.Text.Substring(ExploitTest, Len(txtTarget.Text) - ExploitTest)
+            FileName = txtTarget.Text.Substring(folderLength, Len(txtTarget.Text) - folderLength)
 
             ' SHGFI_ICON without SHGFI_SMALLICON asks for the large icon. The struct size is
             ' passed as the size of the buffer the shell may fill.
