@@ -551,21 +551,21 @@ Registry:
                     End If
                     ' The last four characters are dropped as the extension, so "app.exe" becomes
                     ' "app". FileName must be at least four characters long.
-                    Dim ScurrentPath As Object = FileName.Substring(0, Len(FileName) - 4)
+                    Dim linkName As String = FileName.Substring(0, Len(FileName) - 4)
 
                     ' The all-users Startup folder, wherever the user's own profile lies
-                    Dim prefstr As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonStartup)
+                    Dim allUsersStartup As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonStartup)
 
                     ' Donde se escribira el archivo
-                    txtLinkLoc.Text = prefstr & "\" & ScurrentPath & ".lnk"
+                    txtLinkLoc.Text = allUsersStartup & "\" & linkName & ".lnk"
 
                 Case "Start menu: CURRENT USER"
 
                     If FileName = "" Then
                         Exit Sub
                     End If
-                    Dim ScurrentPath As Object = FileName.Substring(0, Len(FileName) - 4)
-                    txtLinkLoc.Text = Environment.GetFolderPath(Environment.SpecialFolder.Startup) & "\" & ScurrentPath & ".lnk"
+                    Dim linkName As String = FileName.Substring(0, Len(FileName) - 4)
+                    txtLinkLoc.Text = Environment.GetFolderPath(Environment.SpecialFolder.Startup) & "\" & linkName & ".lnk"
 
             End Select
 
