@@ -339,14 +339,14 @@ Partial Public Class ShellLinkTest
             SaveEdit = True
 
             If Form1.NewEntry Then
-                Dim CURRENT_regftw As String
+                Dim CURRENT_regPath As String
                 Dim CURRENT_regName As String
                 Dim CURRENT_regvalue As String
                 Dim CURRENT_regStart As String
                 Dim objbaseReg As Microsoft.Win32.RegistryKey
 
 
-                CURRENT_regftw = RegLocFull
+                CURRENT_regPath = RegLocFull
                 CURRENT_regName = lblProgName.Text
 
                 ' Target and arguments are joined with one space even when the arguments are
@@ -361,19 +361,19 @@ Partial Public Class ShellLinkTest
 
                     objbaseReg = Microsoft.Win32.Registry.CurrentUser
 
-                    ModReg.SaveSettingString(objbaseReg, CURRENT_regftw, CURRENT_regName, CURRENT_regvalue, ModReg.SaveStringType.REG_SZ)
+                    ModReg.SaveSettingString(objbaseReg, CURRENT_regPath, CURRENT_regName, CURRENT_regvalue, ModReg.SaveStringType.REG_SZ)
 
                 ElseIf InStr(CURRENT_regStart, "MACHINE") Then
 
                     objbaseReg = Microsoft.Win32.Registry.LocalMachine
 
-                    ModReg.SaveSettingString(objbaseReg, CURRENT_regftw, CURRENT_regName, CURRENT_regvalue, ModReg.SaveStringType.REG_SZ)
+                    ModReg.SaveSettingString(objbaseReg, CURRENT_regPath, CURRENT_regName, CURRENT_regvalue, ModReg.SaveStringType.REG_SZ)
 
                 ElseIf InStr(CURRENT_regStart, "HKEY_USER") Then
 
                     objbaseReg = Microsoft.Win32.Registry.Users
 
-                    ModReg.SaveSettingString(objbaseReg, CURRENT_regftw, CURRENT_regName, CURRENT_regvalue, ModReg.SaveStringType.REG_SZ)
+                    ModReg.SaveSettingString(objbaseReg, CURRENT_regPath, CURRENT_regName, CURRENT_regvalue, ModReg.SaveStringType.REG_SZ)
                 End If
 
                 SaveEdit = False
