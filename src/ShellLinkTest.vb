@@ -397,22 +397,22 @@ Registry:
                     REgStart = Form1.startList.Items(Form1.PassIndex).SubItems(3).Text
                     If InStr(REgStart, "CURRENT_") Then
                         ' Registro de usuario (HKCU)
-                        Dim REgtype As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
-                        Dim Cname As String = lblProgName.Text
-                        Dim Cvalue As String = txtTarget.Text & " " & txtArgs.Text
-                        ModReg.SaveSettingString(REgtype, RegLocFull, Cname, Cvalue, ModReg.SaveStringType.REG_SZ)
+                        Dim baseReg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
+                        Dim valueName As String = lblProgName.Text
+                        Dim valueData As String = txtTarget.Text & " " & txtArgs.Text
+                        ModReg.SaveSettingString(baseReg, RegLocFull, valueName, valueData, ModReg.SaveStringType.REG_SZ)
                     ElseIf InStr(REgStart, "MACHINE_") Then
                         ' Registro de localmasquina (HKML)
-                        Dim REgtype As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
-                        Dim Cname As String = lblProgName.Text
-                        Dim Cvalue As String = txtTarget.Text & " " & txtArgs.Text
-                        ModReg.SaveSettingString(REgtype, RegLocFull, Cname, Cvalue, ModReg.SaveStringType.REG_SZ)
+                        Dim baseReg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
+                        Dim valueName As String = lblProgName.Text
+                        Dim valueData As String = txtTarget.Text & " " & txtArgs.Text
+                        ModReg.SaveSettingString(baseReg, RegLocFull, valueName, valueData, ModReg.SaveStringType.REG_SZ)
                     ElseIf InStr(REgStart, "HKEY_USER") Then
                         ' Registro de Usuarios (HKU)
-                        Dim REgtype As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.Users
-                        Dim Cname As String = lblProgName.Text
-                        Dim Cvalue As String = txtTarget.Text & " " & txtArgs.Text
-                        ModReg.SaveSettingString(REgtype, RegLocFull, Cname, Cvalue, ModReg.SaveStringType.REG_SZ)
+                        Dim baseReg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.Users
+                        Dim valueName As String = lblProgName.Text
+                        Dim valueData As String = txtTarget.Text & " " & txtArgs.Text
+                        ModReg.SaveSettingString(baseReg, RegLocFull, valueName, valueData, ModReg.SaveStringType.REG_SZ)
 
                     End If
 
