@@ -604,10 +604,10 @@ Registry:
             ' Obligando el programa al nombre de variable
             lblProgName.Text = Form1.PassList.Items(Form1.PassIndex).Text
             ' STRIPING.. checkm/daty de configuracion de registro sobre el objetivo
-            Dim TxTStriped As String = ModGen.Stripper(Form1.PassList.Items(Form1.PassIndex).SubItems(1).Text)
+            Dim strippedTarget As String = ModGen.Stripper(Form1.PassList.Items(Form1.PassIndex).SubItems(1).Text)
 
             ' Poner el contenido del string encima del programa de textbox
-            txtTarget.Text = TxTStriped
+            txtTarget.Text = strippedTarget
 
             'Traer desde el string la ultima  información desde el segundo sub texto 
             If Form1.PassList.Items(Form1.PassIndex).SubItems(1).Text <> "" Then
