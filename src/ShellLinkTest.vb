@@ -580,8 +580,8 @@ Registry:
 
     Private Sub ShellLinkTest_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
-        ' Loadm appends items, so it relies on Load running only once per form instance.
-        Loadm()
+        ' LoadStartPlaces appends items, so it relies on Load running only once per form instance.
+        LoadStartPlaces()
 
         ' Registro (Editar selecionar datos desde el registro)
         If Form1.StartupType = "registry" And Form1.EditEntry = True Then
@@ -676,7 +676,7 @@ Registry:
 #End Region
 
     ' Cargando las tareas dentro de la boxlist
-    Sub Loadm()
+    Sub LoadStartPlaces()
 
 
         ' These texts must match the Case labels in StartPlace_SelectedIndexChanged and
