@@ -530,8 +530,7 @@ Registry:
             ' SHGFI_ICON without SHGFI_SMALLICON asks for the large icon. The struct size is
             ' passed as the size of the buffer the shell may fill.
             Dim retVal As IntPtr = SHGetFileInfo(txtTarget.Text, 0, fi, Marshal.SizeOf(fi), SHGFI_ICON)
-            Dim retIcon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
-            Dim ic As Icon = retIcon
+            Dim ic As Icon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
             If ic IsNot Nothing Then
                 picIcon.Image = ic.ToBitmap
                 ic.Dispose()
@@ -721,8 +720,7 @@ Registry:
             txtIconIdx.Text = .IconIndex
 
             Dim retVal As IntPtr = SHGetFileInfo(txtTarget.Text, 0, fi, Marshal.SizeOf(fi), SHGFI_ICON)
-            Dim retIcon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
-            Dim ic As Icon = retIcon
+            Dim ic As Icon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
             If ic IsNot Nothing Then
                 picIcon.Image = ic.ToBitmap
                 ic.Dispose()
@@ -751,9 +749,8 @@ Registry:
         Dim fi As SHFileInfo = New SHFileInfo()
 
         Dim retVal As IntPtr = SHGetFileInfo(txtTarget.Text, 0, fi, Marshal.SizeOf(fi), SHGFI_ICON)
-        Dim retIcon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
 
-        Dim ic As Icon = retIcon
+        Dim ic As Icon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
         If ic IsNot Nothing Then
             picIcon.Image = ic.ToBitmap
             ic.Dispose()
