@@ -339,14 +339,14 @@ Partial Public Class ShellLinkTest
             SaveEdit = True
 
             If Form1.NewEntry Then
-                Dim CURRENT_regftw As String
+                Dim CURRENT_regPath As String
                 Dim CURRENT_regName As String
                 Dim CURRENT_regvalue As String
                 Dim CURRENT_regStart As String
                 Dim objbaseReg As Microsoft.Win32.RegistryKey
 
 
-                CURRENT_regftw = RegLocFull
+                CURRENT_regPath = RegLocFull
                 CURRENT_regName = lblProgName.Text
 
                 ' Target and arguments are joined with one space even when the arguments are
@@ -361,19 +361,19 @@ Partial Public Class ShellLinkTest
 
                     objbaseReg = Microsoft.Win32.Registry.CurrentUser
 
-                    ModReg.SaveSettingString(objbaseReg, CURRENT_regftw, CURRENT_regName, CURRENT_regvalue, ModReg.SaveStringType.REG_SZ)
+                    ModReg.SaveSettingString(objbaseReg, CURRENT_regPath, CURRENT_regName, CURRENT_regvalue, ModReg.SaveStringType.REG_SZ)
 
                 ElseIf InStr(CURRENT_regStart, "MACHINE") Then
 
                     objbaseReg = Microsoft.Win32.Registry.LocalMachine
 
-                    ModReg.SaveSettingString(objbaseReg, CURRENT_regftw, CURRENT_regName, CURRENT_regvalue, ModReg.SaveStringType.REG_SZ)
+                    ModReg.SaveSettingString(objbaseReg, CURRENT_regPath, CURRENT_regName, CURRENT_regvalue, ModReg.SaveStringType.REG_SZ)
 
                 ElseIf InStr(CURRENT_regStart, "HKEY_USER") Then
 
                     objbaseReg = Microsoft.Win32.Registry.Users
 
-                    ModReg.SaveSettingString(objbaseReg, CURRENT_regftw, CURRENT_regName, CURRENT_regvalue, ModReg.SaveStringType.REG_SZ)
+                    ModReg.SaveSettingString(objbaseReg, CURRENT_regPath, CURRENT_regName, CURRENT_regvalue, ModReg.SaveStringType.REG_SZ)
                 End If
 
                 SaveEdit = False
@@ -397,22 +397,22 @@ Registry:
                     REgStart = Form1.startList.Items(Form1.PassIndex).SubItems(3).Text
                     If InStr(REgStart, "CURRENT_") Then
                         ' Registro de usuario (HKCU)
-                        Dim REgtype As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
-                        Dim Cname As String = lblProgName.Text
-                        Dim Cvalue As String = txtTarget.Text & " " & txtArgs.Text
-                        ModReg.SaveSettingString(REgtype, RegLocFull, Cname, Cvalue, ModReg.SaveStringType.REG_SZ)
+                        Dim baseReg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
+                        Dim valueName As String = lblProgName.Text
+                        Dim valueData As String = txtTarget.Text & " " & txtArgs.Text
+                        ModReg.SaveSettingString(baseReg, RegLocFull, valueName, valueData, ModReg.SaveStringType.REG_SZ)
                     ElseIf InStr(REgStart, "MACHINE_") Then
                         ' Registro de localmasquina (HKML)
-                        Dim REgtype As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
-                        Dim Cname As String = lblProgName.Text
-                        Dim Cvalue As String = txtTarget.Text & " " & txtArgs.Text
-                        ModReg.SaveSettingString(REgtype, RegLocFull, Cname, Cvalue, ModReg.SaveStringType.REG_SZ)
+                        Dim baseReg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
+                        Dim valueName As String = lblProgName.Text
+                        Dim valueData As String = txtTarget.Text & " " & txtArgs.Text
+                        ModReg.SaveSettingString(baseReg, RegLocFull, valueName, valueData, ModReg.SaveStringType.REG_SZ)
                     ElseIf InStr(REgStart, "HKEY_USER") Then
                         ' Registro de Usuarios (HKU)
-                        Dim REgtype As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.Users
-                        Dim Cname As String = lblProgName.Text
-                        Dim Cvalue As String = txtTarget.Text & " " & txtArgs.Text
-                        ModReg.SaveSettingString(REgtype, RegLocFull, Cname, Cvalue, ModReg.SaveStringType.REG_SZ)
+                        Dim baseReg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.Users
+                        Dim valueName As String = lblProgName.Text
+                        Dim valueData As String = txtTarget.Text & " " & txtArgs.Text
+                        ModReg.SaveSettingString(baseReg, RegLocFull, valueName, valueData, ModReg.SaveStringType.REG_SZ)
 
                     End If
 
@@ -522,18 +522,15 @@ Registry:
             ' the last backslash. Example: "C:\Tools\app.exe" gives 9, so the folder is
             ' "C:\Tools\" and FileName is "app.exe". With no backslash it gives 0 and FileName is
             ' the whole text.
-            Dim ExploitTest As Object = InStrRev(txtTarget.Text, "\")
-            Dim ExploitTeststr As Object = txtTarget.Text.Substring(0, ExploitTest)
-            Dim ExploitTesto As Object = ExploitTeststr
+            Dim folderLength As Integer = InStrRev(txtTarget.Text, "\")
 
 
-            FileName = txtTarget.Text.Substring(ExploitTest, Len(txtTarget.Text) - ExploitTest)
+            FileName = txtTarget.Text.Substring(folderLength, Len(txtTarget.Text) - folderLength)
 
             ' SHGFI_ICON without SHGFI_SMALLICON asks for the large icon. The struct size is
             ' passed as the size of the buffer the shell may fill.
             Dim retVal As IntPtr = SHGetFileInfo(txtTarget.Text, 0, fi, Marshal.SizeOf(fi), SHGFI_ICON)
-            Dim retIcon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
-            Dim ic As Icon = retIcon
+            Dim ic As Icon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
             If ic IsNot Nothing Then
                 picIcon.Image = ic.ToBitmap
                 ic.Dispose()
@@ -553,21 +550,21 @@ Registry:
                     End If
                     ' The last four characters are dropped as the extension, so "app.exe" becomes
                     ' "app". FileName must be at least four characters long.
-                    Dim ScurrentPath As Object = FileName.Substring(0, Len(FileName) - 4)
+                    Dim linkName As String = FileName.Substring(0, Len(FileName) - 4)
 
                     ' The all-users Startup folder, wherever the user's own profile lies
-                    Dim prefstr As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonStartup)
+                    Dim allUsersStartup As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonStartup)
 
                     ' Donde se escribira el archivo
-                    txtLinkLoc.Text = prefstr & "\" & ScurrentPath & ".lnk"
+                    txtLinkLoc.Text = allUsersStartup & "\" & linkName & ".lnk"
 
                 Case "Start menu: CURRENT USER"
 
                     If FileName = "" Then
                         Exit Sub
                     End If
-                    Dim ScurrentPath As Object = FileName.Substring(0, Len(FileName) - 4)
-                    txtLinkLoc.Text = Environment.GetFolderPath(Environment.SpecialFolder.Startup) & "\" & ScurrentPath & ".lnk"
+                    Dim linkName As String = FileName.Substring(0, Len(FileName) - 4)
+                    txtLinkLoc.Text = Environment.GetFolderPath(Environment.SpecialFolder.Startup) & "\" & linkName & ".lnk"
 
             End Select
 
@@ -582,8 +579,8 @@ Registry:
 
     Private Sub ShellLinkTest_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
-        ' Loadm appends items, so it relies on Load running only once per form instance.
-        Loadm()
+        ' LoadStartPlaces appends items, so it relies on Load running only once per form instance.
+        LoadStartPlaces()
 
         ' Registro (Editar selecionar datos desde el registro)
         If Form1.StartupType = "registry" And Form1.EditEntry = True Then
@@ -606,10 +603,10 @@ Registry:
             ' Obligando el programa al nombre de variable
             lblProgName.Text = Form1.PassList.Items(Form1.PassIndex).Text
             ' STRIPING.. checkm/daty de configuracion de registro sobre el objetivo
-            Dim TxTStriped As String = ModGen.Stripper(Form1.PassList.Items(Form1.PassIndex).SubItems(1).Text)
+            Dim strippedTarget As String = ModGen.Stripper(Form1.PassList.Items(Form1.PassIndex).SubItems(1).Text)
 
             ' Poner el contenido del string encima del programa de textbox
-            txtTarget.Text = TxTStriped
+            txtTarget.Text = strippedTarget
 
             'Traer desde el string la ultima  información desde el segundo sub texto 
             If Form1.PassList.Items(Form1.PassIndex).SubItems(1).Text <> "" Then
@@ -678,7 +675,7 @@ Registry:
 #End Region
 
     ' Cargando las tareas dentro de la boxlist
-    Sub Loadm()
+    Sub LoadStartPlaces()
 
 
         ' These texts must match the Case labels in StartPlace_SelectedIndexChanged and
@@ -723,8 +720,7 @@ Registry:
             txtIconIdx.Text = .IconIndex
 
             Dim retVal As IntPtr = SHGetFileInfo(txtTarget.Text, 0, fi, Marshal.SizeOf(fi), SHGFI_ICON)
-            Dim retIcon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
-            Dim ic As Icon = retIcon
+            Dim ic As Icon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
             If ic IsNot Nothing Then
                 picIcon.Image = ic.ToBitmap
                 ic.Dispose()
@@ -753,9 +749,8 @@ Registry:
         Dim fi As SHFileInfo = New SHFileInfo()
 
         Dim retVal As IntPtr = SHGetFileInfo(txtTarget.Text, 0, fi, Marshal.SizeOf(fi), SHGFI_ICON)
-        Dim retIcon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
 
-        Dim ic As Icon = retIcon
+        Dim ic As Icon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
         If ic IsNot Nothing Then
             picIcon.Image = ic.ToBitmap
             ic.Dispose()
