@@ -49,7 +49,7 @@ Public Class Create
     ''' In edit mode the same dialog is reused, and only the button caption tells the user the save
     ''' will replace an entry.
     ''' </summary>
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Create_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Form1.EditIt = True Then
             Button4.Text = "Save Edit"
         Else
