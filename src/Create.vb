@@ -106,7 +106,7 @@ Public Class Create
                     SaveSettingString(Global.Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Windows\CurrentVersion\" & DelayedStart & "Once", TextBox6.Text, TextBox4.Text & " " & TextBox8.Text, SaveStringType.REG_SZ)
                     Written = "HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\" & DelayedStart & "Once\" & TextBox6.Text
                 Case "Start menu: ALL USERS"
-                    Dim appiconpath
+                    Dim allusersfolder
                     If TextBox6.Text = "" Then Exit Sub
                     ' Forces the name to end in ".lnk", cutting everything from the first period.
                     ' "MyApp" becomes "MyApp.lnk" and "My.App.exe" becomes "My.lnk". The
@@ -125,15 +125,15 @@ Public Class Create
                     ' With no delay the shortcut goes into the all-users Startup folder. With a
                     ' delay it goes into the AllUsers folder beside the application.
                     Dim ShellFolders As Global.Microsoft.Win32.RegistryKey = Global.Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders")
-                    appiconpath = CStr(ShellFolders.GetValue("Common Start Menu"))
+                    allusersfolder = CStr(ShellFolders.GetValue("Common Start Menu"))
                     ShellFolders.Close()
                     If Seconds.Value = 0 And minutes.Value = 0 And hours.Value = 0 Then
-                        appiconpath &= "\Programs\Startup\"
+                        allusersfolder &= "\Programs\Startup\"
                     Else
-                        appiconpath = Application.StartupPath & "\AllUsers\"
+                        allusersfolder = Application.StartupPath & "\AllUsers\"
                     End If
                     Dim oLink As IWshRuntimeLibrary.IWshShortcut
-                    Written = appiconpath & TextBox6.Text
+                    Written = allusersfolder & TextBox6.Text
                     oLink = CType(objShell.CreateShortcut(Written), IWshRuntimeLibrary.IWshShortcut)
                     oLink.IconLocation = TextBox4.Text
                     oLink.TargetPath = TextBox4.Text
