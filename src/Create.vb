@@ -246,7 +246,6 @@ Public Class Create
     Public Sub AddImages(ByVal strFileName As String, ByVal IsFolder As Boolean)
         Dim shfi As SHFILEINFO
         Dim bmpIcon As Bitmap
-        Dim retVal As IntPtr
         With shfi
             ' Pre-filled to the same lengths as the SizeConst values on the ByValTStr fields.
             .szDisplayName = New String(Chr(0), MAX_PATH)
@@ -256,7 +255,7 @@ Public Class Create
         ' Where the shell gives no icon (no file, or no shell32 on this host) a blank image is
         ' added instead, so the list still holds one image.
         Try
-            retVal = SHGetFileInfo(strFileName, 0, shfi, Marshal.SizeOf(shfi), SHGFI_ICON Or SHGFI_LARGEICON)
+            SHGetFileInfo(strFileName, 0, shfi, Marshal.SizeOf(shfi), SHGFI_ICON Or SHGFI_LARGEICON)
             ' The bitmap is a copy, so the icon and the shell's handle are freed.
             Dim ShellIcon As Icon = System.Drawing.Icon.FromHandle(shfi.hIcon)
             bmpIcon = ShellIcon.ToBitmap
