@@ -265,7 +265,7 @@ Public Class Create
             bmpIcon = New Bitmap(32, 32)
         End Try
         ' Keyed by file name. The list scales each image to its 32x32 size.
-        imlLargeListView.Images.Add(strFileName.ToString, bmpIcon)
+        imlLargeListView.Images.Add(strFileName, bmpIcon)
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         picIcon.Visible = False
