@@ -69,7 +69,7 @@ Public Class Create
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         ' Captured before anything is written, so the same value can be handed back to
         ' Form1.SelIndex just before DeleteIt.
-        Dim Pos As String = Form1.SelIndex
+        Dim Pos As Integer = Form1.SelIndex
         Try
             ' Tries all of the next steps unless there is an error
             If Seconds.Value = 0 And minutes.Value = 0 And hours.Value = 0 Then
@@ -178,7 +178,7 @@ Public Class Create
             ' place has just overwritten the old entry, so nothing is deleted.
             Dim Kept As Boolean = False
             If Form1.EditIt = True Then
-                With If(Form1.ListView5.Focused, Form1.ListView5, Form1.startList).Items(CInt(Pos))
+                With If(Form1.ListView5.Focused, Form1.ListView5, Form1.startList).Items(Pos)
                     Kept = LCase(Written) = LCase(.SubItems(3).Text) Or LCase(Written) = LCase(.SubItems(3).Text & .SubItems(2).Text & "\" & .Text)
                 End With
             End If
