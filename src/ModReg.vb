@@ -47,7 +47,7 @@ Module ModReg
 
             Dim lResult As Integer, lHandle As IntPtr, lResLen As Integer
             Dim Buffer As String
-            Dim u As Integer
+            Dim lType As Integer
             Dim lRootkey As IntPtr
 
             ' These are the Win32 predefined root handles. The match is by reference, so only the
@@ -71,7 +71,7 @@ Module ModReg
             lResult = RegOpenKey(lRootkey, strPath, lHandle)
             ' Buffer is still Nothing here, so this call only stores the data size in lResLen. The
             ' second call then fills a buffer of exactly that many characters.
-            lResult = RegQueryValueEx(lHandle, strValue, 0, u, Buffer, lResLen)
+            lResult = RegQueryValueEx(lHandle, strValue, 0, lType, Buffer, lResLen)
 
             If lResult = 0 Then
                 Buffer = New String(" "c, lResLen)
