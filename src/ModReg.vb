@@ -127,7 +127,6 @@ Module ModReg
 
     Public Function GetSettingByte(ByRef hKey As Microsoft.Win32.RegistryKey, ByRef strPath As String, ByRef strValue As String) As Byte()
 
-        Dim b() As Byte
         Dim regkey As RegistryKey
 
         regkey = hKey.OpenSubKey(strPath, True)
@@ -136,7 +135,7 @@ Module ModReg
             GetSettingByte = CType(regkey.GetValue(strValue, Nothing), Byte())
             regkey.Close()
         Else
-            GetSettingByte = b
+            GetSettingByte = Nothing
         End If
 
     End Function
