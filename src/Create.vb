@@ -42,7 +42,6 @@ Public Class Create
     End Structure
     Private Declare Auto Function SHGetFileInfo Lib "shell32.dll" (ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Int32, ByVal uFlags As Int32) As IntPtr
     Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
-    Dim strKeyAllUsers As String
     Public DelayedStart As String
 
     ''' <summary>
