@@ -42,14 +42,13 @@ Public Class Create
     End Structure
     Private Declare Auto Function SHGetFileInfo Lib "shell32.dll" (ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Int32, ByVal uFlags As Int32) As IntPtr
     Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
-    Dim strKeyAllUsers As String
     Public DelayedStart As String
 
     ''' <summary>
     ''' In edit mode the same dialog is reused, and only the button caption tells the user the save
     ''' will replace an entry.
     ''' </summary>
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Create_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Form1.EditIt = True Then
             Button4.Text = "Save Edit"
         Else
@@ -69,7 +68,7 @@ Public Class Create
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         ' Captured before anything is written, so the same value can be handed back to
         ' Form1.SelIndex just before DeleteIt.
-        Dim Pos As String = Form1.SelIndex
+        Dim Pos As Integer = Form1.SelIndex
         Try
             ' Tries all of the next steps unless there is an error
             If Seconds.Value = 0 And minutes.Value = 0 And hours.Value = 0 Then
@@ -106,7 +105,7 @@ Public Class Create
                     SaveSettingString(Global.Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Windows\CurrentVersion\" & DelayedStart & "Once", TextBox6.Text, TextBox4.Text & " " & TextBox8.Text, SaveStringType.REG_SZ)
                     Written = "HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\" & DelayedStart & "Once\" & TextBox6.Text
                 Case "Start menu: ALL USERS"
-                    Dim appiconpath
+                    Dim allusersfolder
                     If TextBox6.Text = "" Then Exit Sub
                     ' Forces the name to end in ".lnk", cutting everything from the first period.
                     ' "MyApp" becomes "MyApp.lnk" and "My.App.exe" becomes "My.lnk". The
@@ -125,15 +124,15 @@ Public Class Create
                     ' With no delay the shortcut goes into the all-users Startup folder. With a
                     ' delay it goes into the AllUsers folder beside the application.
                     Dim ShellFolders As Global.Microsoft.Win32.RegistryKey = Global.Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders")
-                    appiconpath = CStr(ShellFolders.GetValue("Common Start Menu"))
+                    allusersfolder = CStr(ShellFolders.GetValue("Common Start Menu"))
                     ShellFolders.Close()
                     If Seconds.Value = 0 And minutes.Value = 0 And hours.Value = 0 Then
-                        appiconpath &= "\Programs\Startup\"
+                        allusersfolder &= "\Programs\Startup\"
                     Else
-                        appiconpath = Application.StartupPath & "\AllUsers\"
+                        allusersfolder = Application.StartupPath & "\AllUsers\"
                     End If
                     Dim oLink As IWshRuntimeLibrary.IWshShortcut
-                    Written = appiconpath & TextBox6.Text
+                    Written = allusersfolder & TextBox6.Text
                     oLink = CType(objShell.CreateShortcut(Written), IWshRuntimeLibrary.IWshShortcut)
                     oLink.IconLocation = TextBox4.Text
                     oLink.TargetPath = TextBox4.Text
@@ -178,7 +177,7 @@ Public Class Create
             ' place has just overwritten the old entry, so nothing is deleted.
             Dim Kept As Boolean = False
             If Form1.EditIt = True Then
-                With If(Form1.ListView5.Focused, Form1.ListView5, Form1.startList).Items(CInt(Pos))
+                With If(Form1.ListView5.Focused, Form1.ListView5, Form1.startList).Items(Pos)
                     Kept = LCase(Written) = LCase(.SubItems(3).Text) Or LCase(Written) = LCase(.SubItems(3).Text & .SubItems(2).Text & "\" & .Text)
                 End With
             End If
@@ -246,7 +245,6 @@ Public Class Create
     Public Sub AddImages(ByVal strFileName As String, ByVal IsFolder As Boolean)
         Dim shfi As SHFILEINFO
         Dim bmpIcon As Bitmap
-        Dim retVal As IntPtr
         With shfi
             ' Pre-filled to the same lengths as the SizeConst values on the ByValTStr fields.
             .szDisplayName = New String(Chr(0), MAX_PATH)
@@ -256,7 +254,7 @@ Public Class Create
         ' Where the shell gives no icon (no file, or no shell32 on this host) a blank image is
         ' added instead, so the list still holds one image.
         Try
-            retVal = SHGetFileInfo(strFileName, 0, shfi, Marshal.SizeOf(shfi), SHGFI_ICON Or SHGFI_LARGEICON)
+            SHGetFileInfo(strFileName, 0, shfi, Marshal.SizeOf(shfi), SHGFI_ICON Or SHGFI_LARGEICON)
             ' The bitmap is a copy, so the icon and the shell's handle are freed.
             Dim ShellIcon As Icon = System.Drawing.Icon.FromHandle(shfi.hIcon)
             bmpIcon = ShellIcon.ToBitmap
@@ -266,7 +264,7 @@ Public Class Create
             bmpIcon = New Bitmap(32, 32)
         End Try
         ' Keyed by file name. The list scales each image to its 32x32 size.
-        imlLargeListView.Images.Add(strFileName.ToString, bmpIcon)
+        imlLargeListView.Images.Add(strFileName, bmpIcon)
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         picIcon.Visible = False

@@ -47,7 +47,7 @@ Module ModReg
 
             Dim lResult As Integer, lHandle As IntPtr, lResLen As Integer
             Dim Buffer As String
-            Dim u As Integer
+            Dim lType As Integer
             Dim lRootkey As IntPtr
 
             ' These are the Win32 predefined root handles. The match is by reference, so only the
@@ -71,7 +71,7 @@ Module ModReg
             lResult = RegOpenKey(lRootkey, strPath, lHandle)
             ' Buffer is still Nothing here, so this call only stores the data size in lResLen. The
             ' second call then fills a buffer of exactly that many characters.
-            lResult = RegQueryValueEx(lHandle, strValue, 0, u, Buffer, lResLen)
+            lResult = RegQueryValueEx(lHandle, strValue, 0, lType, Buffer, lResLen)
 
             If lResult = 0 Then
                 Buffer = New String(" "c, lResLen)
@@ -127,7 +127,6 @@ Module ModReg
 
     Public Function GetSettingByte(ByRef hKey As Microsoft.Win32.RegistryKey, ByRef strPath As String, ByRef strValue As String) As Byte()
 
-        Dim b() As Byte
         Dim regkey As RegistryKey
 
         regkey = hKey.OpenSubKey(strPath, True)
@@ -136,7 +135,7 @@ Module ModReg
             GetSettingByte = CType(regkey.GetValue(strValue, Nothing), Byte())
             regkey.Close()
         Else
-            GetSettingByte = b
+            GetSettingByte = Nothing
         End If
 
     End Function
