@@ -140,7 +140,7 @@ Module ModReg
 
     End Function
 
-    Public Function SaveSettingByte(ByVal hKey As Microsoft.Win32.RegistryKey, ByVal strPath As String, ByVal strValue As String, ByVal Data() As String, Optional ByVal SetEmpty As Boolean = False) As Boolean
+    Public Function SaveSettingMultiString(ByVal hKey As Microsoft.Win32.RegistryKey, ByVal strPath As String, ByVal strValue As String, ByVal Data() As String, Optional ByVal SetEmpty As Boolean = False) As Boolean
 
         Dim regkey As RegistryKey
 

@@ -15,7 +15,7 @@ Partial Public Class ShellLinkTest
     Private components As System.ComponentModel.Container
 
     Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
-    Private WithEvents lblProgName As System.Windows.Forms.TextBox
+    Private WithEvents txtProgName As System.Windows.Forms.TextBox
 
     ' Elementos arbitrarios del programa
     Private WithEvents Label6 As System.Windows.Forms.Label
@@ -64,7 +64,7 @@ Partial Public Class ShellLinkTest
         Me.Label5 = New System.Windows.Forms.Label()
         Me.StartPlace = New System.Windows.Forms.ComboBox()
         Me.CheckBox1 = New System.Windows.Forms.CheckBox()
-        Me.lblProgName = New System.Windows.Forms.TextBox()
+        Me.txtProgName = New System.Windows.Forms.TextBox()
         CType(Me.picIcon, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -263,18 +263,18 @@ Partial Public Class ShellLinkTest
         Me.CheckBox1.Text = "Auto start Enabled"
         Me.CheckBox1.UseVisualStyleBackColor = True
         '
-        'lblProgName
+        'txtProgName
         '
-        Me.lblProgName.Location = New System.Drawing.Point(120, 70)
-        Me.lblProgName.Name = "lblProgName"
-        Me.lblProgName.Size = New System.Drawing.Size(246, 20)
-        Me.lblProgName.TabIndex = 30
+        Me.txtProgName.Location = New System.Drawing.Point(120, 70)
+        Me.txtProgName.Name = "txtProgName"
+        Me.txtProgName.Size = New System.Drawing.Size(246, 20)
+        Me.txtProgName.TabIndex = 30
         '
         'ShellLinkTest
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(379, 319)
-        Me.Controls.Add(Me.lblProgName)
+        Me.Controls.Add(Me.txtProgName)
         Me.Controls.Add(Me.CheckBox1)
         Me.Controls.Add(Me.Label5)
         Me.Controls.Add(Me.StartPlace)

@@ -347,7 +347,7 @@ Partial Public Class ShellLinkTest
 
 
                 CURRENT_regPath = RegLocFull
-                CURRENT_regName = lblProgName.Text
+                CURRENT_regName = txtProgName.Text
 
                 ' Target and arguments are joined with one space even when the arguments are
                 ' empty, so "C:\app.exe" with no arguments is stored as "C:\app.exe ".
@@ -398,19 +398,19 @@ Registry:
                     If InStr(REgStart, "CURRENT_") Then
                         ' Registro de usuario (HKCU)
                         Dim baseReg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
-                        Dim valueName As String = lblProgName.Text
+                        Dim valueName As String = txtProgName.Text
                         Dim valueData As String = txtTarget.Text & " " & txtArgs.Text
                         ModReg.SaveSettingString(baseReg, RegLocFull, valueName, valueData, ModReg.SaveStringType.REG_SZ)
                     ElseIf InStr(REgStart, "MACHINE_") Then
                         ' Registro de localmasquina (HKML)
                         Dim baseReg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
-                        Dim valueName As String = lblProgName.Text
+                        Dim valueName As String = txtProgName.Text
                         Dim valueData As String = txtTarget.Text & " " & txtArgs.Text
                         ModReg.SaveSettingString(baseReg, RegLocFull, valueName, valueData, ModReg.SaveStringType.REG_SZ)
                     ElseIf InStr(REgStart, "HKEY_USER") Then
                         ' Registro de Usuarios (HKU)
                         Dim baseReg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.Users
-                        Dim valueName As String = lblProgName.Text
+                        Dim valueName As String = txtProgName.Text
                         Dim valueData As String = txtTarget.Text & " " & txtArgs.Text
                         ModReg.SaveSettingString(baseReg, RegLocFull, valueName, valueData, ModReg.SaveStringType.REG_SZ)
 
@@ -424,7 +424,7 @@ Registry:
                     ' "HKEY_CURRENT_USER\Software\Startup
                     ' Defender\HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Run".
                     ' Registry.SetValue creates any missing keys.
-                    My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Startup Defender\" & RegLocStart & RegLocFull, lblProgName.Text, txtTarget.Text & " " & txtArgs.Text)
+                    My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Startup Defender\" & RegLocStart & RegLocFull, txtProgName.Text, txtTarget.Text & " " & txtArgs.Text)
 
                 End If
 
@@ -529,7 +529,7 @@ Registry:
 
             ' SHGFI_ICON without SHGFI_SMALLICON asks for the large icon. The struct size is
             ' passed as the size of the buffer the shell may fill.
-            Dim retVal As IntPtr = SHGetFileInfo(txtTarget.Text, 0, fi, Marshal.SizeOf(fi), SHGFI_ICON)
+            SHGetFileInfo(txtTarget.Text, 0, fi, Marshal.SizeOf(fi), SHGFI_ICON)
             Dim ic As Icon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
             If ic IsNot Nothing Then
                 picIcon.Image = ic.ToBitmap
@@ -538,7 +538,7 @@ Registry:
                 DestroyIcon(fi.hIcon)
             End If
 
-            lblProgName.Text = FileName
+            txtProgName.Text = FileName
             Select StartPlace.Text
 
                 Case "Start menu: ALL USERS"
@@ -601,7 +601,7 @@ Registry:
             End If
 
             ' Obligando el programa al nombre de variable
-            lblProgName.Text = Form1.PassList.Items(Form1.PassIndex).Text
+            txtProgName.Text = Form1.PassList.Items(Form1.PassIndex).Text
             ' STRIPING.. checkm/daty de configuracion de registro sobre el objetivo
             Dim strippedTarget As String = ModGen.Stripper(Form1.PassList.Items(Form1.PassIndex).SubItems(1).Text)
 
@@ -719,7 +719,7 @@ Registry:
             txtIconFile.Text = .IconPath
             txtIconIdx.Text = .IconIndex
 
-            Dim retVal As IntPtr = SHGetFileInfo(txtTarget.Text, 0, fi, Marshal.SizeOf(fi), SHGFI_ICON)
+            SHGetFileInfo(txtTarget.Text, 0, fi, Marshal.SizeOf(fi), SHGFI_ICON)
             Dim ic As Icon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
             If ic IsNot Nothing Then
                 picIcon.Image = ic.ToBitmap
@@ -748,7 +748,7 @@ Registry:
 
         Dim fi As SHFileInfo = New SHFileInfo()
 
-        Dim retVal As IntPtr = SHGetFileInfo(txtTarget.Text, 0, fi, Marshal.SizeOf(fi), SHGFI_ICON)
+        SHGetFileInfo(txtTarget.Text, 0, fi, Marshal.SizeOf(fi), SHGFI_ICON)
 
         Dim ic As Icon = If(fi.hIcon = IntPtr.Zero, Nothing, System.Drawing.Icon.FromHandle(fi.hIcon))
         If ic IsNot Nothing Then

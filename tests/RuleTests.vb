@@ -417,7 +417,7 @@ Public Module RuleTests
             F.Show()
             F.StartPlace.Text = "Registry: HKEY_CURRENT_USER\Run\"
             F.StartPlace.Text = "Registry: HKEY_CURRENT_USER\RunOnceEx\"
-            Find("lblProgName").Text = "OnceExApp"
+            Find("txtProgName").Text = "OnceExApp"
             Find("txtTarget").Text = "C:\p\oncex.exe"
             CType(Find("btnSave"), Button).PerformClick()
             Same("C:\p\oncex.exe ", Read(Registry.CurrentUser, OnceEx, "OnceExApp"))
