@@ -176,10 +176,8 @@ TimerRestart:
         If Not key Is Nothing Then
             theSubValueNames = key.GetValueNames()
             key.Close()
-            Cou = 0
-            ' Cou is 0 here, so this is the upper bound of the first dimension. With no values it
-            ' is -1 and the loop does not run.
-            For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
+            ' With no values the upper bound is -1 and the loop does not run.
+            For Cou = 0 To theSubValueNames.GetUpperBound(0)
                 objLI = WhichOne.Items.Add(theSubValueNames(Cou))
                 objLSI = New ListViewItem.ListViewSubItem
                 objLSI.Text = ModReg.GetSettingString(RootKey, strPath, theSubValueNames(Cou), False)
@@ -194,8 +192,7 @@ TimerRestart:
         If Not key Is Nothing Then
             theSubValueNames = key.GetValueNames()
             key.Close()
-            Cou = 0
-            For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
+            For Cou = 0 To theSubValueNames.GetUpperBound(0)
                 objLI = WhichOne.Items.Add(theSubValueNames(Cou))
                 objLSI = New ListViewItem.ListViewSubItem
                 objLSI.Text = ModReg.GetSettingString(RootKey, strPath, theSubValueNames(Cou), False)
@@ -211,8 +208,7 @@ TimerRestart:
         If Not key Is Nothing Then
             theSubValueNames = key.GetValueNames()
             key.Close()
-            Cou = 0
-            For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
+            For Cou = 0 To theSubValueNames.GetUpperBound(0)
                 objLI = WhichOne.Items.Add(theSubValueNames(Cou))
                 objLSI = New ListViewItem.ListViewSubItem
                 objLSI.Text = ModReg.GetSettingString(RootKey, strPath, theSubValueNames(Cou), False)
@@ -231,8 +227,7 @@ TimerRestart:
             If Not key Is Nothing Then
                 theSubValueNames = key.GetValueNames()
                 key.Close()
-                Cou = 0
-                For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
+                For Cou = 0 To theSubValueNames.GetUpperBound(0)
                     objLI = WhichOne.Items.Add(theSubValueNames(Cou))
                     objLSI = New ListViewItem.ListViewSubItem
                     objLSI.Text = ModReg.GetSettingString(RootKey, strPath, theSubValueNames(Cou), False)
@@ -247,8 +242,7 @@ TimerRestart:
             If Not key Is Nothing Then
                 theSubValueNames = key.GetValueNames()
                 key.Close()
-                Cou = 0
-                For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
+                For Cou = 0 To theSubValueNames.GetUpperBound(0)
                     objLI = WhichOne.Items.Add(theSubValueNames(Cou))
                     objLSI = New ListViewItem.ListViewSubItem
                     objLSI.Text = ModReg.GetSettingString(RootKey, strPath, theSubValueNames(Cou), False)
@@ -265,8 +259,7 @@ TimerRestart:
             If Not key Is Nothing Then
                 theSubValueNames = key.GetValueNames()
                 key.Close()
-                Cou = 0
-                For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
+                For Cou = 0 To theSubValueNames.GetUpperBound(0)
                     objLI = WhichOne.Items.Add(theSubValueNames(Cou))
                     objLSI = New ListViewItem.ListViewSubItem
                     objLSI.Text = ModReg.GetSettingString(RootKey, strPath, theSubValueNames(Cou), False)
@@ -283,8 +276,7 @@ TimerRestart:
             If Not key Is Nothing Then
                 theSubValueNames = key.GetValueNames()
                 key.Close()
-                Cou = 0
-                For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
+                For Cou = 0 To theSubValueNames.GetUpperBound(0)
                     ' The second argument sets the item's image index to the value's position in
                     ' the key.
                     objLI = WhichOne.Items.Add(theSubValueNames(Cou), Cou)
@@ -304,8 +296,7 @@ TimerRestart:
             If Not key Is Nothing Then
                 theSubValueNames = key.GetValueNames()
                 key.Close()
-                Cou = 0
-                For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
+                For Cou = 0 To theSubValueNames.GetUpperBound(0)
                     objLI = WhichOne.Items.Add(theSubValueNames(Cou), Cou)
                     objLSI = New ListViewItem.ListViewSubItem
                     objLSI.Text = ModReg.GetSettingString(RootKey, strPath, theSubValueNames(Cou), False)
@@ -320,8 +311,7 @@ TimerRestart:
             If Not key Is Nothing Then
                 theSubValueNames = key.GetValueNames()
                 key.Close()
-                Cou = 0
-                For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
+                For Cou = 0 To theSubValueNames.GetUpperBound(0)
                     objLI = WhichOne.Items.Add(theSubValueNames(Cou), Cou)
                     objLSI = New ListViewItem.ListViewSubItem
                     objLSI.Text = ModReg.GetSettingString(RootKey, strPath, theSubValueNames(Cou), False)
@@ -468,8 +458,7 @@ TimerRestart:
         If Not key Is Nothing Then
             theSubValueNames = key.GetValueNames()
             key.Close()
-            Cou = 0
-            For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
+            For Cou = 0 To theSubValueNames.GetUpperBound(0)
                 objLI = ListView1.Items.Add(theSubValueNames(Cou))
                 objLSI = New ListViewItem.ListViewSubItem
                 objLSI.Text = ModReg.GetSettingString(RootKey, strPath, theSubValueNames(Cou), False)
@@ -484,8 +473,7 @@ TimerRestart:
         If Not key Is Nothing Then
             theSubValueNames = key.GetValueNames()
             key.Close()
-            Cou = 0
-            For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
+            For Cou = 0 To theSubValueNames.GetUpperBound(0)
                 objLI = ListView1.Items.Add(theSubValueNames(Cou))
                 objLSI = New ListViewItem.ListViewSubItem
                 objLSI.Text = ModReg.GetSettingString(RootKey, strPath, theSubValueNames(Cou), False)
@@ -501,8 +489,7 @@ TimerRestart:
         If Not key Is Nothing Then
             theSubValueNames = key.GetValueNames()
             key.Close()
-            Cou = 0
-            For Cou = 0 To theSubValueNames.GetUpperBound(Cou)
+            For Cou = 0 To theSubValueNames.GetUpperBound(0)
                 objLI = ListView1.Items.Add(theSubValueNames(Cou))
                 objLSI = New ListViewItem.ListViewSubItem
                 objLSI.Text = ModReg.GetSettingString(RootKey, strPath, theSubValueNames(Cou), False)
