@@ -11,7 +11,7 @@ Partial Public Class Form1
     Public ProcSelIndex As Integer
     Private Declare Function ExtractIcon Lib "shell32.dll" (ByVal hIcon As IntPtr, ByVal lpszExeFileName As String, ByVal nIconIndex As Integer) As IntPtr
     Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
-    Private LWL As ListViewItem
+    Private ListRow As ListViewItem
     Private ProcessSorter As ListviewItemSorterClass
 
     Friend WithEvents ContextMenuStrip3 As System.Windows.Forms.ContextMenuStrip
@@ -38,9 +38,9 @@ Partial Public Class Form1
         Me.Update()
 
         For Each proc As System.Diagnostics.Process In ProList
-          LWL = Nothing
+          ListRow = Nothing
           Try
-            LWL = ListW.Items.Add(proc.ProcessName, 54)
+            ListRow = ListW.Items.Add(proc.ProcessName, 54)
             Dim SD As String
 
             ' WorkingSet64 is in bytes, and the units step by 1000, not 1024. For example, 45000
@@ -60,28 +60,28 @@ Partial Public Class Form1
 
 
             End If
-            LWL.Tag = proc.ProcessName
-            LWL.SubItems.Add(SD)
-            LWL.SubItems.Add(proc.Responding)
+            ListRow.Tag = proc.ProcessName
+            ListRow.SubItems.Add(SD)
+            ListRow.SubItems.Add(proc.Responding)
             ' Reading PriorityClass throws for processes this account can't open, so those rows
             ' show "Unknown".
             Try
-                LWL.SubItems.Add(proc.PriorityClass.ToString)
+                ListRow.SubItems.Add(proc.PriorityClass.ToString)
 
             Catch ex As Exception
-                LWL.SubItems.Add("Unknown")
+                ListRow.SubItems.Add("Unknown")
             End Try
-            LWL.SubItems.Add(proc.Id)
+            ListRow.SubItems.Add(proc.Id)
             ' MainModule throws for processes that can't be opened. Such a row gets no path column
             ' and keeps image 54.
             Try
-                LWL.SubItems.Add((proc.MainModule.FileName))
+                ListRow.SubItems.Add((proc.MainModule.FileName))
 
                 myicon = ExtractIcon(IntPtr.Zero, proc.MainModule.FileName, 0)
                 theicon = Icon.FromHandle(Me.myicon)
                 processImg.Images.Add(theicon)
                 ' The icon just added is the last image.
-                LWL.ImageIndex = processImg.Images.Count - 1
+                ListRow.ImageIndex = processImg.Images.Count - 1
                 ' The list keeps its own copy, so each handle is freed once it is added.
                 DestroyIcon(Me.myicon)
                 myicon = IntPtr.Zero
@@ -90,7 +90,7 @@ Partial Public Class Form1
             End Try
           Catch ex As Exception
             ' The process ended while the list was read (Mono reads it only now): it is left out.
-            If LWL IsNot Nothing Then ListW.Items.Remove(LWL)
+            If ListRow IsNot Nothing Then ListW.Items.Remove(ListRow)
           End Try
         Next
         ListW.EndUpdate()
@@ -127,28 +127,28 @@ Partial Public Class Form1
 
             service = Services(y)
 
-            LWL = ListView6.Items.Add((service.DisplayName), 83)
+            ListRow = ListView6.Items.Add((service.DisplayName), 83)
             ' Statuses are matched on the lowercased enum name. Pending states fall to black.
             Select Case LCase(service.Status.ToString)
                 Case "stopped"
-                    LWL.ForeColor = Color.Red
+                    ListRow.ForeColor = Color.Red
 
                 Case "running"
-                    LWL.ForeColor = Color.Green
+                    ListRow.ForeColor = Color.Green
 
                 Case "paused"
-                    LWL.ForeColor = Color.Orange
+                    ListRow.ForeColor = Color.Orange
 
                 Case Else
-                    LWL.ForeColor = Color.Black
+                    ListRow.ForeColor = Color.Black
             End Select
-            LWL.SubItems.Add(service.ServiceName)
+            ListRow.SubItems.Add(service.ServiceName)
 
-            LWL.SubItems.Add(service.Status.ToString)
+            ListRow.SubItems.Add(service.Status.ToString)
 
-            LWL.SubItems.Add(service.ServiceType.ToString)
+            ListRow.SubItems.Add(service.ServiceType.ToString)
 
-            LWL.SubItems.Add(y + 1)
+            ListRow.SubItems.Add(y + 1)
         Next
 
         Cursor = Cursors.Default

@@ -470,9 +470,9 @@ theend:
 
     Public Sub ReEnable(ByVal wlist As ListView, ByVal SeleNdx As Integer)
         Dim REnable As String = wlist.Items(SeleNdx).SubItems(3).Text
-        Dim ROKE As RegistryKey
-        Dim DV As String
-        Dim vv As String
+        Dim HiveKey As RegistryKey
+        Dim ValueName As String
+        Dim StoredCommand As String
         ' Column 3 holds the root label, and the hive is picked by substring match in this order.
         If InStr(REnable, "CURRENT") Then
             ' Substring(44) drops a 44-character prefix. That is the length of "Software\Startup
@@ -480,25 +480,25 @@ theend:
             ' original key path, e.g. "Software\Microsoft\Windows\CurrentVersion\Run". A path
             ' shorter than 44 characters throws ArgumentOutOfRangeException.
             strPath = wlist.Items(SeleNdx).SubItems(2).Text.Substring(44, (Len(wlist.Items(SeleNdx).SubItems(2).Text) - 44))
-            ROKE = Microsoft.Win32.Registry.CurrentUser
-            DV = wlist.Items(SeleNdx).SubItems(0).Text
-            vv = wlist.Items(SeleNdx).SubItems(1).Text
-            SaveSettingString(ROKE, strPath, DV, vv, SaveStringType.REG_SZ)
+            HiveKey = Microsoft.Win32.Registry.CurrentUser
+            ValueName = wlist.Items(SeleNdx).SubItems(0).Text
+            StoredCommand = wlist.Items(SeleNdx).SubItems(1).Text
+            SaveSettingString(HiveKey, strPath, ValueName, StoredCommand, SaveStringType.REG_SZ)
         ElseIf InStr(REnable, "MACHINE") Then
             ' 45 is the same prefix with "HKEY_LOCAL_MACHINE\" instead (26 + 19).
             strPath = wlist.Items(SeleNdx).SubItems(2).Text.Substring(45, (Len(wlist.Items(SeleNdx).SubItems(2).Text) - 45))
-            ROKE = Microsoft.Win32.Registry.LocalMachine
-            DV = wlist.Items(SeleNdx).SubItems(0).Text
-            vv = wlist.Items(SeleNdx).SubItems(1).Text
-            SaveSettingString(ROKE, strPath, DV, vv, SaveStringType.REG_SZ)
+            HiveKey = Microsoft.Win32.Registry.LocalMachine
+            ValueName = wlist.Items(SeleNdx).SubItems(0).Text
+            StoredCommand = wlist.Items(SeleNdx).SubItems(1).Text
+            SaveSettingString(HiveKey, strPath, ValueName, StoredCommand, SaveStringType.REG_SZ)
         ElseIf InStr(REnable, "HKEY_USER") Then
             ' 36 is the same prefix with "HKEY_USER\" (26 + 10), the label GetCU gives to .DEFAULT
             ' rows.
             strPath = wlist.Items(SeleNdx).SubItems(2).Text.Substring(36, (Len(wlist.Items(SeleNdx).SubItems(2).Text) - 36))
-            ROKE = Microsoft.Win32.Registry.Users
-            DV = wlist.Items(SeleNdx).SubItems(0).Text
-            vv = wlist.Items(SeleNdx).SubItems(1).Text
-            SaveSettingString(ROKE, strPath, DV, vv, SaveStringType.REG_SZ)
+            HiveKey = Microsoft.Win32.Registry.Users
+            ValueName = wlist.Items(SeleNdx).SubItems(0).Text
+            StoredCommand = wlist.Items(SeleNdx).SubItems(1).Text
+            SaveSettingString(HiveKey, strPath, ValueName, StoredCommand, SaveStringType.REG_SZ)
         Else
             ' No hive to write back to, so the disabled copy and the row stay as they are.
             Exit Sub
@@ -524,19 +524,19 @@ theend:
 
     Public Sub RemoveEnabled(ByVal wlist As ListView, ByVal SeleNdx As Integer)
         Dim REnable As String = wlist.Items(SeleNdx).SubItems(3).Text
-        Dim ROKE As RegistryKey
+        Dim HiveKey As RegistryKey
         If InStr(REnable, "CURRENT") Then
             strPath = wlist.Items(SeleNdx).SubItems(2).Text.Substring(44, (Len(wlist.Items(SeleNdx).SubItems(2).Text) - 44))
-            ROKE = Microsoft.Win32.Registry.CurrentUser
+            HiveKey = Microsoft.Win32.Registry.CurrentUser
         ElseIf InStr(REnable, "MACHINE") Then
             strPath = wlist.Items(SeleNdx).SubItems(2).Text.Substring(45, (Len(wlist.Items(SeleNdx).SubItems(2).Text) - 45))
-            ROKE = Microsoft.Win32.Registry.LocalMachine
+            HiveKey = Microsoft.Win32.Registry.LocalMachine
         ElseIf InStr(REnable, "HKEY_USER") Then
             strPath = wlist.Items(SeleNdx).SubItems(2).Text.Substring(36, (Len(wlist.Items(SeleNdx).SubItems(2).Text) - 36))
-            ROKE = Microsoft.Win32.Registry.Users
+            HiveKey = Microsoft.Win32.Registry.Users
         End If
-        Dim RV As String = wlist.Items(SeleNdx).SubItems(0).Text
-        Dim RVV As String = wlist.Items(SeleNdx).SubItems(1).Text
-        SaveSettingString(Microsoft.Win32.Registry.CurrentUser, strPath, RV, RVV, SaveStringType.REG_SZ)
+        Dim ValueName As String = wlist.Items(SeleNdx).SubItems(0).Text
+        Dim StoredCommand As String = wlist.Items(SeleNdx).SubItems(1).Text
+        SaveSettingString(Microsoft.Win32.Registry.CurrentUser, strPath, ValueName, StoredCommand, SaveStringType.REG_SZ)
     End Sub
 End Class
